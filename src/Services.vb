@@ -1,11 +1,11 @@
-Imports BrateNoCommon.Enums
-Imports BrateNoCommon.Criteria
-Imports BrateNoCommon.Reports.InitializationInfo
-Imports BrateNoCommon.Reports.Criteria
-Imports BrateNoCommon.ReportCriteriaForms
-Imports BrateNoCommon.ReportCriteriaForms.InitializationInfo
-Imports BrateNoCommon.Reports.POCO
-Imports BrateNoCommon.Core
+Imports DocuProCommon.Enums
+Imports DocuProCommon.Criteria
+Imports DocuProCommon.Reports.InitializationInfo
+Imports DocuProCommon.Reports.Criteria
+Imports DocuProCommon.ReportCriteriaForms
+Imports DocuProCommon.ReportCriteriaForms.InitializationInfo
+Imports DocuProCommon.Reports.POCO
+Imports DocuProCommon.Core
 Imports Processors
 
 ''' <summary>
@@ -316,7 +316,7 @@ Public Class ReportsService
         Return _reportsProcessor.Value.GetReceiptAdjustmentSummaryItems(adjustmentTransactionIds, affectsCash)
     End Function
 
-    Public Function GetReportDefinitionComboBoxItemsByReportType(reportType As ReportTypes) As List(Of BrateNoCommon.POCO.Lookups.StandardComboBoxItem)
+    Public Function GetReportDefinitionComboBoxItemsByReportType(reportType As ReportTypes) As List(Of DocuProCommon.POCO.Lookups.StandardComboBoxItem)
         Return _reportsProcessor.Value.GetReportDefinitionComboBoxItemsByReportType(reportType)
     End Function
 
@@ -328,7 +328,7 @@ Public Class ReportsService
         Return _reportsProcessor.Value.GetReportTypeForReportDefinition(reportDefinitionId)
     End Function
 
-    <BrateNoCommon.Core.Attributes.ExcludeFromCodeCoverage(ExcludeFromCodeCoverageReasons.PoorProcessorCoverage)>
+    <DocuProCommon.Core.Attributes.ExcludeFromCodeCoverage(ExcludeFromCodeCoverageReasons.PoorProcessorCoverage)>
     Public Function GetRevenueSummaryReportData(criteria As RevenueSummaryReportCriteria(Of RevenueSummaryReportItem)) As List(Of RevenueSummaryReportItem)
         Return _reportsProcessor.Value.GetRevenueSummaryReportData(criteria)
     End Function

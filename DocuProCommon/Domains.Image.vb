@@ -1,0 +1,7 @@
+Namespace Domains.Image
+    Public Class ImageInfo
+    End Class
+
+    Public Class PrintImageInfo
+    End Class
+End Namespace

@@ -1,0 +1,22 @@
+Namespace Reports.Criteria
+    Public Class FeeAndReceptionReportCriteria(Of T)
+        Public Property ShowAccountBreakdown As Boolean
+        Public Property ShowAddresses As Boolean
+        Public Property ShowAllParties As Boolean
+        Public Property ShowLegals As Boolean
+        Public Property ShowRelatedDocuments As Boolean
+        Public Property OnlyPrimary As Boolean
+        Public Property ExcludePrimary As Boolean
+        Public Property TransposeFirstAndLastName As Boolean
+        Public Property TranspositionDeliminateCharachter As String
+    End Class
+
+    Public Class RevenueSummaryReportCriteria(Of T)
+    End Class
+
+    Public Class AdjustmentReportCriteria
+    End Class
+
+    Public Class BirthDeathRecordsReportCriteria
+    End Class
+End Namespace

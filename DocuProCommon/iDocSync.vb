@@ -1,0 +1,7 @@
+Namespace iDocSync
+    Public Class iDocExportCriteria
+    End Class
+
+    Public Class iDocExportResults
+    End Class
+End Namespace

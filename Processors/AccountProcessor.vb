@@ -1,0 +1,18 @@
+Public Class AccountProcessor
+    Inherits ProcessorBase
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(connectionString As String)
+        MyBase.New(connectionString)
+    End Sub
+
+    Public Function GetRevenueAccountBreakdownsByDocumentId(documentIds As List(Of Integer)) As List(Of RevenueAccountBreakdown)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetAccountsForSelection(criteria As AccountCriteria) As List(Of StandardComboBoxItem)
+        Throw New NotImplementedException()
+    End Function
+End Class

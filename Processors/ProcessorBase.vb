@@ -1,0 +1,47 @@
+''' <summary>
+''' Holds the connection string. SQLite stands in for the county's SQL Server database; each call
+''' opens its own connection.
+''' </summary>
+Public MustInherit Class ProcessorBase
+    Protected ReadOnly ConnectionString As String
+
+    Public Sub New()
+        Me.New("Data Source=records.db")
+    End Sub
+
+    Public Sub New(connectionString As String)
+        Me.ConnectionString = connectionString
+    End Sub
+
+    Protected Function Query(Of T)(sql As String, Optional param As Object = Nothing) As List(Of T)
+        Using connection As New SqliteConnection(ConnectionString)
+            Return connection.Query(Of T)(sql, param).ToList()
+        End Using
+    End Function
+
+    Protected Function QueryFirst(Of T)(sql As String, Optional param As Object = Nothing) As T
+        Using connection As New SqliteConnection(ConnectionString)
+            Return connection.QueryFirstOrDefault(Of T)(sql, param)
+        End Using
+    End Function
+
+    Protected Function Execute(sql As String, Optional param As Object = Nothing) As Integer
+        Using connection As New SqliteConnection(ConnectionString)
+            Return connection.Execute(sql, param)
+        End Using
+    End Function
+
+    ''' <summary>Runs an INSERT and gives the new row's id.</summary>
+    Protected Function Insert(sql As String, Optional param As Object = Nothing) As Integer
+        Using connection As New SqliteConnection(ConnectionString)
+            Return connection.ExecuteScalar(Of Integer)(sql & "; SELECT last_insert_rowid();", param)
+        End Using
+    End Function
+
+    ''' <summary>Rows of Value and DisplayText, ordered by display text, with an optional first entry.</summary>
+    Protected Function ComboBoxItems(sql As String, param As Object, includeFirst As Boolean, Optional firstText As String = "") As List(Of StandardComboBoxItem)
+        Dim items = Query(Of StandardComboBoxItem)(sql & " ORDER BY DisplayText", param)
+        If includeFirst Then items.Insert(0, New StandardComboBoxItem With {.Value = 0, .DisplayText = If(firstText, "")})
+        Return items
+    End Function
+End Class
