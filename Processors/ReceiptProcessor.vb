@@ -8,23 +8,11 @@ Public Class ReceiptProcessor
         MyBase.New(connectionString)
     End Sub
 
-    Public Function GetReceiptById(receiptId As Integer) As ReceiptEntity
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub UpdateReceipt(ByRef receipt As ReceiptEntity)
-        Throw New NotImplementedException()
-    End Sub
-
     Public Sub AddFeeStructureEntities(feeStructureEntities As List(Of FeeStructureEntity))
         Throw New NotImplementedException()
     End Sub
 
     Public Sub AddMissingFeeInputsFromFeeStructureImport(feeInputsToAdd As List(Of FeeInputExport))
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Sub AddEventLogReceiptDetail(receiptEvent As EventLogReceiptDetailsEntity)
         Throw New NotImplementedException()
     End Sub
 
@@ -49,18 +37,6 @@ Public Class ReceiptProcessor
     End Function
 
     Public Sub DeleteReceiptAdjustmentType(receiptAdjustmentTypeID As Integer)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function DoesPoaHaveReceipt(poaId As Integer) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub DeleteReceipt(receiptId As Integer, reverseAutoNumber As Boolean)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Sub DeleteExistingPoaTransactions(poaId As Integer)
         Throw New NotImplementedException()
     End Sub
 
@@ -104,35 +80,11 @@ Public Class ReceiptProcessor
         Throw New NotImplementedException()
     End Function
 
-    Public Function GetFeeItemIDsUsedForReceiptItem(receiptItemID As Integer) As List(Of Integer)
-        Throw New NotImplementedException()
-    End Function
-
     Public Function GetFeeInputEntity(feeInputId As Integer) As FeeInputEntity
         Throw New NotImplementedException()
     End Function
 
-    Public Function GetFeeInputsForReceipt(receiptItemId As Long) As List(Of ReceiptInputEntity)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetFeeItemsToBeViewedAsReceiptLineItems(receiptId As Object) As List(Of FeeItemAsReceiptItem)
-        Throw New NotImplementedException()
-    End Function
-
     Public Function GetMatchingFeeStructures(feeStructureNamesToFind As List(Of String)) As List(Of String)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetAccountsWithAdjustmentsOnlySummary(criteria As TransactionCriteria) As List(Of RevenueAccountAdjustmentReportItem)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetAdjustmentReceipt(receiptId As Long) As AdjustmentReceipt
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetAdjustmentTotal(criteria As TransactionCriteria) As Decimal
         Throw New NotImplementedException()
     End Function
 
@@ -144,35 +96,7 @@ Public Class ReceiptProcessor
         Throw New NotImplementedException()
     End Function
 
-    Public Function GetReceiptReportFeeItems(receiptID As Integer) As List(Of ReceiptFeeItemBreakdown)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetReceiptTransactionsInfo(receiptId As Integer) As List(Of VoidTransactionInfo)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetReceiptTypes(includeBlankEntryFirst As Boolean) As List(Of String)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetSupportReceiptDetails(receiptId As Long) As SupportReceiptDetailsGridItem
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetSupportTransactionItemsForReciept(receiptId As Long) As List(Of SupportTransactionGridItem)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetSupportReceiptItemsForReceipt(receiptId As Long) As List(Of SupportReceiptItemGridItem)
-        Throw New NotImplementedException()
-    End Function
-
     Public Function GetUnmatchedFeeInputs(feeInputCodesToCheck As List(Of String)) As List(Of String)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetVoidReceipt(receiptId As Integer) As AdjustmentReceipt
         Throw New NotImplementedException()
     End Function
 
@@ -204,10 +128,6 @@ Public Class ReceiptProcessor
         Throw New NotImplementedException()
     End Function
 
-    Public Function SaveReceiptAdjustment(adjustment As AdjustmentReceipt, userId As Integer, workstation As String) As List(Of ValidationItem)
-        Throw New NotImplementedException()
-    End Function
-
     Public Function SaveReceiptAdjustmentType(receiptAdjustmentType As ReceiptAdjustmentType, doValidation As Boolean) As List(Of ValidationItem)
         Throw New NotImplementedException()
     End Function
@@ -217,6 +137,86 @@ Public Class ReceiptProcessor
     End Sub
 
     Public Function ValidateFeeItem(feeItem As FeeItem) As List(Of ValidationItem)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetReceiptById(receiptId As Integer) As ReceiptEntity
+        Throw New NotImplementedException()
+    End Function
+
+    Public Sub UpdateReceipt(ByRef receipt As ReceiptEntity)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Sub AddEventLogReceiptDetail(receiptEvent As EventLogReceiptDetailsEntity)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Function DoesPoaHaveReceipt(poaId As Integer) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Sub DeleteReceipt(receiptId As Integer, reverseAutoNumber As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Sub DeleteExistingPoaTransactions(poaId As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Function GetFeeItemIDsUsedForReceiptItem(receiptItemID As Integer) As List(Of Integer)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetFeeInputsForReceipt(receiptItemId As Long) As List(Of ReceiptInputEntity)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetFeeItemsToBeViewedAsReceiptLineItems(receiptId As Object) As List(Of FeeItemAsReceiptItem)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetAccountsWithAdjustmentsOnlySummary(criteria As TransactionCriteria) As List(Of RevenueAccountAdjustmentReportItem)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetAdjustmentReceipt(receiptId As Long) As AdjustmentReceipt
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetAdjustmentTotal(criteria As TransactionCriteria) As Decimal
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetReceiptReportFeeItems(receiptID As Integer) As List(Of ReceiptFeeItemBreakdown)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetReceiptTransactionsInfo(receiptId As Integer) As List(Of VoidTransactionInfo)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetReceiptTypes(includeBlankEntryFirst As Boolean) As List(Of String)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetSupportReceiptDetails(receiptId As Long) As SupportReceiptDetailsGridItem
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetSupportTransactionItemsForReciept(receiptId As Long) As List(Of SupportTransactionGridItem)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetSupportReceiptItemsForReceipt(receiptId As Long) As List(Of SupportReceiptItemGridItem)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function GetVoidReceipt(receiptId As Integer) As AdjustmentReceipt
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function SaveReceiptAdjustment(adjustment As AdjustmentReceipt, userId As Integer, workstation As String) As List(Of ValidationItem)
         Throw New NotImplementedException()
     End Function
 
