@@ -7,12 +7,15 @@ Namespace Entities
     End Class
 
     Public Class FeeItemEntity
+        Inherits POCO.FeeItem
     End Class
 
     Public Class FeeStructureEntity
+        Inherits POCO.FeeStructure
     End Class
 
     Public Class FeeInputEntity
+        Inherits POCO.FeeInput
     End Class
 
     Public Class ReceiptEntity

@@ -27,12 +27,25 @@ Namespace POCO
     End Class
 
     Public Class FeeStructure
+        Public Property FeeStructureId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean = True
     End Class
 
     Public Class FeeInput
+        Public Property FeeInputId As Integer
+        Public Property Name As String
+        Public Property Code As String
     End Class
 
     Public Class FeeItem
+        Public Property FeeItemId As Integer
+        Public Property FeeStructureId As Integer
+        Public Property Name As String
+        Public Property FeeInputId As Integer?
+        Public Property Amount As Decimal
+        Public Property AccountId As Integer?
+        Public Property IsActive As Boolean = True
     End Class
 
     Public Class PaymentType

@@ -37,7 +37,9 @@ Public Class DepartmentProcessor
     End Sub
 
     Public Function GetDepartmentsForSelection(criteria As DepartmentCriteria) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Dim sql = "SELECT DepartmentId AS Value, Name AS DisplayText FROM Departments WHERE IsActive = 1 AND (@UserId IS NULL OR DepartmentId IN (SELECT DepartmentId FROM UserDepartments WHERE UserId = @UserId))"
+        If criteria.DepartmentIDFilters IsNot Nothing Then sql &= " AND DepartmentId IN @DepartmentIDFilters"
+        Return ComboBoxItems(sql, criteria, criteria.IncludeAdditionalItemFirst)
     End Function
 
     Public Function SaveDepartment(department As Department, doValidation As Boolean) As List(Of ValidationItem)

@@ -29,7 +29,7 @@ Public Class InstrumentProcessor
     End Function
 
     Public Function GetInstrumentGroupComboBoxItems(criteria As InstrumentGroupCriteria) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Return ComboBoxItems("SELECT InstrumentGroupId AS Value, Name AS DisplayText FROM InstrumentGroups", Nothing, False)
     End Function
 
     Public Function GetInstrumentIDsAssciatedToBookType(bookTypeID As Integer) As List(Of Integer)

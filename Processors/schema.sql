@@ -27,3 +27,5 @@ CREATE TABLE Receipts (ReceiptId INTEGER PRIMARY KEY, ReceiptNumber INTEGER, Rec
 CREATE TABLE ReceiptItems (ReceiptItemId INTEGER PRIMARY KEY, ReceiptId INTEGER NOT NULL, DocumentId INTEGER, FeeStructureId INTEGER);
 CREATE TABLE ReceiptInputs (ReceiptInputId INTEGER PRIMARY KEY, ReceiptItemId INTEGER NOT NULL, FeeInputId INTEGER NOT NULL, Quantity REAL NOT NULL DEFAULT 0);
 CREATE TABLE Transactions (TransactionId INTEGER PRIMARY KEY, ReceiptId INTEGER, CustomerId INTEGER, Amount REAL NOT NULL, PaymentTypeId INTEGER, CashDrawerId INTEGER, AccountId INTEGER, ReceiptAdjustmentTypeId INTEGER, TransactionDate TEXT, IsVoid INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE CustomFieldGroups (CustomFieldGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId INTEGER, Name TEXT NOT NULL, DataType TEXT, SortOrder INTEGER NOT NULL DEFAULT 0);
