@@ -12,11 +12,18 @@ Namespace Reports.Criteria
     End Class
 
     Public Class RevenueSummaryReportCriteria(Of T)
+        Public Property StartDate As Date
+        Public Property EndDate As Date
     End Class
 
     Public Class AdjustmentReportCriteria
+        Public Property StartDate As Date
+        Public Property EndDate As Date
     End Class
 
     Public Class BirthDeathRecordsReportCriteria
+        Public Property RecordType As String
+        Public Property StartDate As Date?
+        Public Property EndDate As Date?
     End Class
 End Namespace

@@ -25,23 +25,48 @@ Namespace Reports.POCO
     End Class
 
     Public Class BusinessRegistrationReportItem
+        Public Property BusinessRegistrationId As Integer
+        Public Property BusinessName As String
+        Public Property OwnerName As String
+        Public Property Address As String
+        Public Property ExpirationDate As Date?
     End Class
 
     Public Class CPLRenewalReportItem
+        Public Property CPLId As Integer
+        Public Property LicenseNumber As String
+        Public Property Name As String
+        Public Property Address As String
+        Public Property ExpirationDate As Date?
     End Class
 
     Public Class AdjustmentReportItem
+        Public Property TransactionId As Integer
+        Public Property ReceiptId As Integer
+        Public Property AdjustmentType As String
+        Public Property Amount As Decimal
+        Public Property TransactionDate As Date
     End Class
 
     Public Class AdjustmentSummaryItem
+        Public Property AdjustmentType As String
+        Public Property Total As Decimal
     End Class
 
     Public Class RevenueSummaryReportItem
+        Public Property AccountId As Integer
+        Public Property AccountName As String
+        Public Property Total As Decimal
     End Class
 
     Public Class RevenueAccountAdjustmentReportItem
     End Class
 
     Public Class BirthDeathRecordsData
+        Public Property BirthDeathRecordId As Integer
+        Public Property RecordType As String
+        Public Property Name As String
+        Public Property EventDate As Date
+        Public Property Place As String
     End Class
 End Namespace

@@ -29,3 +29,6 @@ CREATE TABLE ReceiptInputs (ReceiptInputId INTEGER PRIMARY KEY, ReceiptItemId IN
 CREATE TABLE Transactions (TransactionId INTEGER PRIMARY KEY, ReceiptId INTEGER, CustomerId INTEGER, Amount REAL NOT NULL, PaymentTypeId INTEGER, CashDrawerId INTEGER, AccountId INTEGER, ReceiptAdjustmentTypeId INTEGER, TransactionDate TEXT, IsVoid INTEGER NOT NULL DEFAULT 0);
 CREATE TABLE CustomFieldGroups (CustomFieldGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
 CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId INTEGER, Name TEXT NOT NULL, DataType TEXT, SortOrder INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE BusinessRegistrations (BusinessRegistrationId INTEGER PRIMARY KEY, BusinessName TEXT NOT NULL, OwnerName TEXT, Address TEXT, ExpirationDate TEXT);
+CREATE TABLE CPLs (CPLId INTEGER PRIMARY KEY, LicenseNumber TEXT, Name TEXT NOT NULL, Address TEXT, ExpirationDate TEXT);
+CREATE TABLE BirthDeathRecords (BirthDeathRecordId INTEGER PRIMARY KEY, RecordType TEXT NOT NULL, Name TEXT NOT NULL, EventDate TEXT NOT NULL, Place TEXT);
