@@ -129,6 +129,9 @@ Namespace POCO
     End Class
 
     Public Class RelatedDocument
+        Public Property DocumentId As Integer
+        Public Property RelatedDocumentId As Integer
+        Public Property RelatedDocumentNumber As String
     End Class
 
     Public Class CustomField

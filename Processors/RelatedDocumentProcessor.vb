@@ -9,11 +9,11 @@ Public Class RelatedDocumentProcessor
     End Sub
 
     Public Function GetRelatedToDocumentsByDocumentId(documentIds As List(Of Integer)) As List(Of RelatedDocument)
-        Throw New NotImplementedException()
+        Return Query(Of RelatedDocument)("SELECT r.DocumentId, r.RelatedDocumentId, d.DocumentNumber AS RelatedDocumentNumber FROM RelatedDocuments r JOIN Documents d ON d.DocumentId = r.RelatedDocumentId WHERE r.DocumentId IN @documentIds ORDER BY r.DocumentId, d.DocumentNumber", New With {documentIds})
     End Function
 
     Public Function GetRelatedFromDocumentsByDocumentId(documentIds As List(Of Integer)) As List(Of RelatedDocument)
-        Throw New NotImplementedException()
+        Return Query(Of RelatedDocument)("SELECT r.RelatedDocumentId AS DocumentId, r.DocumentId AS RelatedDocumentId, d.DocumentNumber AS RelatedDocumentNumber FROM RelatedDocuments r JOIN Documents d ON d.DocumentId = r.DocumentId WHERE r.RelatedDocumentId IN @documentIds ORDER BY r.RelatedDocumentId, d.DocumentNumber", New With {documentIds})
     End Function
 
     Public Function RelatedExists(documentId As Integer, relatedId As Integer) As Boolean
