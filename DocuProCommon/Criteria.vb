@@ -14,6 +14,8 @@ Namespace Criteria
     End Class
 
     Public Class CustomerCriteria
+        Public Property NameStartsWith As String
+        Public Property CustomerGroupId As Integer
     End Class
 
     Public Class DepartmentCriteria

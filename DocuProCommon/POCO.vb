@@ -3,9 +3,14 @@ Imports DocuProCommon.POCO.Lookups
 
 Namespace POCO
     Public Class Customer
+        Public Property CustomerId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean = True
     End Class
 
     Public Class CustomerLookup
+        Public Property CustomerId As Integer
+        Public Property Name As String
     End Class
 
     Public Class Department

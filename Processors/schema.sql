@@ -29,3 +29,5 @@ CREATE TABLE ReceiptInputs (ReceiptInputId INTEGER PRIMARY KEY, ReceiptItemId IN
 CREATE TABLE Transactions (TransactionId INTEGER PRIMARY KEY, ReceiptId INTEGER, CustomerId INTEGER, Amount REAL NOT NULL, PaymentTypeId INTEGER, CashDrawerId INTEGER, AccountId INTEGER, ReceiptAdjustmentTypeId INTEGER, TransactionDate TEXT, IsVoid INTEGER NOT NULL DEFAULT 0);
 CREATE TABLE CustomFieldGroups (CustomFieldGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
 CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId INTEGER, Name TEXT NOT NULL, DataType TEXT, SortOrder INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE CustomerGroups (CustomerGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE CustomerGroupCustomers (CustomerGroupId INTEGER NOT NULL, CustomerId INTEGER NOT NULL, PRIMARY KEY (CustomerGroupId, CustomerId));

@@ -133,7 +133,7 @@ Public Class CustomerService
             response.IsNew = False
             response.Customer = _CustomerProcessor.Value.GetCustomer(customerId.Value)
         Else
-            response.IsNew = False
+            response.IsNew = True
             response.Customer = New Customer
         End If
 
