@@ -41,18 +41,47 @@ Namespace Entities
     End Class
 
     Public Class CityEntity
+        Public Property CityId As Integer
+        Public Property Name As String
+        Public Property Subdivisions As List(Of SubdivisionEntity)
+    End Class
+
+    Public Class SubdivisionEntity
+        Public Property SubdivisionId As Integer
+        Public Property CityId As Integer
+        Public Property Name As String
     End Class
 
     Public Class LegalEntity
+        Public Property LegalId As Integer
+        Public Property DocumentId As Integer
+        Public Property Description As String
     End Class
 
     Public Class ImageEntity
+        Public Property ImageId As Integer
+        Public Property DocumentId As Integer
+        Public Property PageNumber As Integer
+        Public Property IsPrivate As Boolean
+        Public Property RelativePath As String
+        Public Property FileName As String
     End Class
 
     Public Class HistoricalIndexListingEntity
+        Public Property HistoricalIndexListingId As Integer
+        Public Property Book As String
+        Public Property Page As String
+        Public Property Grantor As String
+        Public Property Grantee As String
+        Public Property RecordedDate As Date?
     End Class
 
     Public Class HistoricalIndexImageEntity
+        Public Property HistoricalIndexImageId As Integer
+        Public Property HistoricalIndexListingId As Integer
+        Public Property PageNumber As Integer
+        Public Property RelativePath As String
+        Public Property FileName As String
     End Class
 
     Public Class MarriageStateFieldEntity

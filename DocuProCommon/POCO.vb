@@ -123,9 +123,21 @@ Namespace POCO
     End Class
 
     Public Class FieldOption
+        Public Property FieldOptionId As Integer
+        Public Property FormId As Integer
+        Public Property FieldName As String
+        Public Property IsVisible As Boolean = True
+        Public Property IsRequired As Boolean
+        Public Property DefaultValue As String
     End Class
 
     Public Class Party
+        Public Property PartyId As Integer
+        Public Property DocumentId As Integer
+        Public Property PartyType As Enums.PartyTypes
+        Public Property Name As String
+        Public Property IsPrimary As Boolean
+        Public Property Address As String
     End Class
 
     Public Class RelatedDocument

@@ -9,10 +9,16 @@ Public Class FieldOptionProcessor
     End Sub
 
     Public Function GetFieldOptions(formID As Integer) As List(Of FieldOption)
-        Throw New NotImplementedException()
+        Return Query(Of FieldOption)("SELECT * FROM FieldOptions WHERE FormId = @formID ORDER BY FieldName", New With {formID})
     End Function
 
     Public Sub SaveFieldOptions(options As List(Of FieldOption))
-        Throw New NotImplementedException()
+        For Each fieldOption In options
+            If fieldOption.FieldOptionId = 0 Then
+                fieldOption.FieldOptionId = Insert("INSERT INTO FieldOptions (FormId, FieldName, IsVisible, IsRequired, DefaultValue) VALUES (@FormId, @FieldName, @IsVisible, @IsRequired, @DefaultValue)", fieldOption)
+            Else
+                Execute("UPDATE FieldOptions SET FormId = @FormId, FieldName = @FieldName, IsVisible = @IsVisible, IsRequired = @IsRequired, DefaultValue = @DefaultValue WHERE FieldOptionId = @FieldOptionId", fieldOption)
+            End If
+        Next
     End Sub
 End Class

@@ -1,6 +1,8 @@
 Public Class ImageProcessor
     Inherits ProcessorBase
 
+    Private Const ImagesSql As String = "SELECT * FROM Images WHERE DocumentId = @documentId ORDER BY PageNumber, ImageId"
+
     Public Sub New()
     End Sub
 
@@ -9,22 +11,22 @@ Public Class ImageProcessor
     End Sub
 
     Public Function GetImagesByDocumentId(documentId As Integer) As List(Of ImageInfo)
-        Throw New NotImplementedException()
+        Return Query(Of ImageInfo)(ImagesSql, New With {documentId})
     End Function
 
     Public Function GetImageEntitiesForDocument(documentId As Integer) As List(Of ImageEntity)
-        Throw New NotImplementedException()
+        Return Query(Of ImageEntity)(ImagesSql, New With {documentId})
     End Function
 
     Public Function GetPrintImageInfosForDocument(documentId As Integer) As List(Of PrintImageInfo)
-        Throw New NotImplementedException()
+        Return Query(Of PrintImageInfo)(ImagesSql, New With {documentId})
     End Function
 
     Public Sub UpdateImage(currentImage As ImageEntity)
-        Throw New NotImplementedException()
+        Execute("UPDATE Images SET DocumentId = @DocumentId, PageNumber = @PageNumber, IsPrivate = @IsPrivate, RelativePath = @RelativePath, FileName = @FileName WHERE ImageId = @ImageId", currentImage)
     End Sub
 
     Public Sub UpdateImageFileAndPath(imageId As Integer, relativePath As String, fileName As String)
-        Throw New NotImplementedException()
+        Execute("UPDATE Images SET RelativePath = @relativePath, FileName = @fileName WHERE ImageId = @imageId", New With {imageId, relativePath, fileName})
     End Sub
 End Class

@@ -29,3 +29,10 @@ CREATE TABLE ReceiptInputs (ReceiptInputId INTEGER PRIMARY KEY, ReceiptItemId IN
 CREATE TABLE Transactions (TransactionId INTEGER PRIMARY KEY, ReceiptId INTEGER, CustomerId INTEGER, Amount REAL NOT NULL, PaymentTypeId INTEGER, CashDrawerId INTEGER, AccountId INTEGER, ReceiptAdjustmentTypeId INTEGER, TransactionDate TEXT, IsVoid INTEGER NOT NULL DEFAULT 0);
 CREATE TABLE CustomFieldGroups (CustomFieldGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
 CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId INTEGER, Name TEXT NOT NULL, DataType TEXT, SortOrder INTEGER NOT NULL DEFAULT 0);
+ALTER TABLE Parties ADD COLUMN Address TEXT;
+CREATE TABLE Cities (CityId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE Subdivisions (SubdivisionId INTEGER PRIMARY KEY, CityId INTEGER NOT NULL, Name TEXT NOT NULL);
+CREATE TABLE Surveys (SurveyId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE HistoricalIndexListings (HistoricalIndexListingId INTEGER PRIMARY KEY, Book TEXT, Page TEXT, Grantor TEXT, Grantee TEXT, RecordedDate TEXT);
+CREATE TABLE HistoricalIndexImages (HistoricalIndexImageId INTEGER PRIMARY KEY, HistoricalIndexListingId INTEGER NOT NULL, PageNumber INTEGER NOT NULL DEFAULT 1, RelativePath TEXT, FileName TEXT);
+CREATE TABLE FieldOptions (FieldOptionId INTEGER PRIMARY KEY, FormId INTEGER NOT NULL, FieldName TEXT NOT NULL, IsVisible INTEGER NOT NULL DEFAULT 1, IsRequired INTEGER NOT NULL DEFAULT 0, DefaultValue TEXT);
