@@ -31,13 +31,22 @@ Namespace Entities
     End Class
 
     Public Class DashboardEntity
+        Public Property DashboardId As Integer
+        Public Property Name As String
+        Public Property IsPublic As Boolean
+        Public Property UserId As Integer?
     End Class
 
     Public Class WidgetEntity
+        Public Property WidgetId As Integer
+        Public Property WidgetCategoryId As Integer
+        Public Property Name As String
         Public Property ViewSecurityKeyId As String
     End Class
 
     Public Class UserDashboardWidgetEntity
+        Public Property WidgetId As Integer
+        Public Property SortOrder As Integer
     End Class
 
     Public Class CityEntity

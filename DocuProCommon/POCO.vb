@@ -132,19 +132,35 @@ Namespace POCO
     End Class
 
     Public Class CustomField
+        Public Property CustomFieldId As Integer
+        Public Property CustomFieldGroupId As Integer
+        Public Property Name As String
+        Public Property DataType As String
+        Public Property SortOrder As Integer
     End Class
 
     Public Class CustomFieldGroup
+        Public Property CustomFieldGroupId As Integer
+        Public Property Name As String
+        Public Property CustomFields As List(Of CustomField)
     End Class
 
     Public Class WidgetCategory
+        Public Property WidgetCategoryId As Integer
+        Public Property Name As String
         Public Property Widgets As List(Of WidgetEntity)
     End Class
 
     Public Class UserDashboardList
+        Public Property DashboardId As Integer
+        Public Property Name As String
+        Public Property IsPublic As Boolean
     End Class
 
     Public Class UserDashboardLoader
+        Public Property WidgetId As Integer
+        Public Property Name As String
+        Public Property SortOrder As Integer
     End Class
 
     Public Class PrintQueue

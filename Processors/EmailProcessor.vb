@@ -9,10 +9,12 @@ Public Class EmailProcessor
     End Sub
 
     Public Function AreAnyEmailAddressesInvalid(emailAddresses As List(Of String)) As Boolean
-        Throw New NotImplementedException()
+        Return emailAddresses.Any(Function(a) Not IsEmailAddressValid(a))
     End Function
 
+    ''' <summary>A single bare address, such as clerk@county.gov; no display name, no list.</summary>
     Public Function IsEmailAddressValid(emailAddress As String) As Boolean
-        Throw New NotImplementedException()
+        Dim parsed As System.Net.Mail.MailAddress = Nothing
+        Return Not String.IsNullOrWhiteSpace(emailAddress) AndAlso System.Net.Mail.MailAddress.TryCreate(emailAddress.Trim(), parsed) AndAlso parsed.Address = emailAddress.Trim()
     End Function
 End Class

@@ -15,4 +15,19 @@ Public Class EmailServiceTests
         Assert.Equal("", other.EmailFromAddress)
         Assert.Equal("", other.EmailServer)
     End Sub
+
+    <Fact>
+    Public Sub Addresses_AreValidOnlyWhenASingleWellFormedAddress()
+        Dim service As New Services.EmailService(_db.ConnectionString)
+        Assert.True(service.IsEmailAddressValid("clerk@county.gov"))
+        Assert.DoesNotContain({"", "clerk@", "a@b.gov, c@d.gov", "Clerk <c@d.gov>"}, Function(a) service.IsEmailAddressValid(a))
+        Assert.True(service.AreAnyEmailAddressesInvalid(New List(Of String) From {"a@county.gov", "b@"}))
+    End Sub
+
+    <Fact>
+    Public Sub FormInfo_PortIsZeroUnlessAPositiveNumber()
+        _db.Run("INSERT INTO Options VALUES ('email_port', 1, '587'), ('email_port', 2, 'abc'), ('email_port', 3, '-25')")
+        Dim service As New Services.EmailService(_db.ConnectionString)
+        Assert.Equal({587, 0, 0}, {1, 2, 3}.Select(Function(u) CInt(service.GetEmailSearchResultsFormInitializationInfo(u).EmailPort)))
+    End Sub
 End Class
