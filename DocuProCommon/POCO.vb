@@ -3,9 +3,14 @@ Imports DocuProCommon.POCO.Lookups
 
 Namespace POCO
     Public Class Customer
+        Public Property CustomerId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean = True
     End Class
 
     Public Class CustomerLookup
+        Public Property CustomerId As Integer
+        Public Property Name As String
     End Class
 
     Public Class Department
@@ -123,9 +128,21 @@ Namespace POCO
     End Class
 
     Public Class FieldOption
+        Public Property FieldOptionId As Integer
+        Public Property FormId As Integer
+        Public Property FieldName As String
+        Public Property IsVisible As Boolean = True
+        Public Property IsRequired As Boolean
+        Public Property DefaultValue As String
     End Class
 
     Public Class Party
+        Public Property PartyId As Integer
+        Public Property DocumentId As Integer
+        Public Property PartyType As Enums.PartyTypes
+        Public Property Name As String
+        Public Property IsPrimary As Boolean
+        Public Property Address As String
     End Class
 
     Public Class RelatedDocument
@@ -135,19 +152,35 @@ Namespace POCO
     End Class
 
     Public Class CustomField
+        Public Property CustomFieldId As Integer
+        Public Property CustomFieldGroupId As Integer
+        Public Property Name As String
+        Public Property DataType As String
+        Public Property SortOrder As Integer
     End Class
 
     Public Class CustomFieldGroup
+        Public Property CustomFieldGroupId As Integer
+        Public Property Name As String
+        Public Property CustomFields As List(Of CustomField)
     End Class
 
     Public Class WidgetCategory
+        Public Property WidgetCategoryId As Integer
+        Public Property Name As String
         Public Property Widgets As List(Of WidgetEntity)
     End Class
 
     Public Class UserDashboardList
+        Public Property DashboardId As Integer
+        Public Property Name As String
+        Public Property IsPublic As Boolean
     End Class
 
     Public Class UserDashboardLoader
+        Public Property WidgetId As Integer
+        Public Property Name As String
+        Public Property SortOrder As Integer
     End Class
 
     Public Class PrintQueue

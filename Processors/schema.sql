@@ -32,3 +32,16 @@ CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId
 CREATE TABLE BusinessRegistrations (BusinessRegistrationId INTEGER PRIMARY KEY, BusinessName TEXT NOT NULL, OwnerName TEXT, Address TEXT, ExpirationDate TEXT);
 CREATE TABLE CPLs (CPLId INTEGER PRIMARY KEY, LicenseNumber TEXT, Name TEXT NOT NULL, Address TEXT, ExpirationDate TEXT);
 CREATE TABLE BirthDeathRecords (BirthDeathRecordId INTEGER PRIMARY KEY, RecordType TEXT NOT NULL, Name TEXT NOT NULL, EventDate TEXT NOT NULL, Place TEXT);
+CREATE TABLE CustomerGroups (CustomerGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE CustomerGroupCustomers (CustomerGroupId INTEGER NOT NULL, CustomerId INTEGER NOT NULL, PRIMARY KEY (CustomerGroupId, CustomerId));
+ALTER TABLE Parties ADD COLUMN Address TEXT;
+CREATE TABLE Cities (CityId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE Subdivisions (SubdivisionId INTEGER PRIMARY KEY, CityId INTEGER NOT NULL, Name TEXT NOT NULL);
+CREATE TABLE Surveys (SurveyId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE HistoricalIndexListings (HistoricalIndexListingId INTEGER PRIMARY KEY, Book TEXT, Page TEXT, Grantor TEXT, Grantee TEXT, RecordedDate TEXT);
+CREATE TABLE HistoricalIndexImages (HistoricalIndexImageId INTEGER PRIMARY KEY, HistoricalIndexListingId INTEGER NOT NULL, PageNumber INTEGER NOT NULL DEFAULT 1, RelativePath TEXT, FileName TEXT);
+CREATE TABLE FieldOptions (FieldOptionId INTEGER PRIMARY KEY, FormId INTEGER NOT NULL, FieldName TEXT NOT NULL, IsVisible INTEGER NOT NULL DEFAULT 1, IsRequired INTEGER NOT NULL DEFAULT 0, DefaultValue TEXT);
+CREATE TABLE Dashboards (DashboardId INTEGER PRIMARY KEY, Name TEXT NOT NULL, IsPublic INTEGER NOT NULL DEFAULT 0, UserId INTEGER);
+CREATE TABLE WidgetCategories (WidgetCategoryId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE Widgets (WidgetId INTEGER PRIMARY KEY, WidgetCategoryId INTEGER, Name TEXT NOT NULL, ViewSecurityKeyId TEXT);
+CREATE TABLE UserDashboardWidgets (DashboardId INTEGER NOT NULL, UserId INTEGER, WidgetId INTEGER NOT NULL, SortOrder INTEGER NOT NULL DEFAULT 0);
