@@ -9,6 +9,13 @@ Namespace Reports.Criteria
         Public Property ExcludePrimary As Boolean
         Public Property TransposeFirstAndLastName As Boolean
         Public Property TranspositionDeliminateCharachter As String
+        Public Property RecordedDateStart As Date?
+        Public Property RecordedDateEnd As Date?
+        Public Property DepartmentIds As List(Of Integer)
+        Public Property InstrumentIds As List(Of Integer)
+        Public Property InstrumentGroupIds As List(Of Integer)
+        Public Property CustomerIds As List(Of Integer)
+        Public Property UserId As Integer
     End Class
 
     Public Class RevenueSummaryReportCriteria(Of T)

@@ -4,6 +4,12 @@ Imports DocuProCommon.POCO
 Namespace Reports.POCO
     Public Class FeeAndReceptionReportIntermediateItem
         Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property Book As String
+        Public Property Page As String
+        Public Property RecordedDate As Date?
+        Public Property InstrumentName As String
+        Public Property Fees As Decimal
     End Class
 
     Public Class FeeAndReceptionReportData
@@ -19,9 +25,17 @@ Namespace Reports.POCO
     End Class
 
     Public Class FeeAndReceptionReportInstrumentSummary
+        Public Property InstrumentId As Integer
+        Public Property InstrumentName As String
+        Public Property DocumentCount As Integer
+        Public Property FeeTotal As Decimal
     End Class
 
     Public Class RevenueAccountBreakdown
+        Public Property DocumentId As Integer
+        Public Property AccountId As Integer
+        Public Property AccountName As String
+        Public Property Amount As Decimal
     End Class
 
     Public Class BusinessRegistrationReportItem

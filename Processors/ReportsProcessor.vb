@@ -1,6 +1,9 @@
 Public Class ReportsProcessor
     Inherits ProcessorBase
 
+    ''' <summary>A document's fees: what its receipt items of receipts not voided were charged.</summary>
+    Private Const DocumentFeesSql As String = "(SELECT IFNULL(SUM(rf.Amount), 0) FROM ReceiptItems ri JOIN Receipts r ON r.ReceiptId = ri.ReceiptId AND r.IsVoid = 0 JOIN ReceiptFeeItems rf ON rf.ReceiptItemId = ri.ReceiptItemId WHERE ri.DocumentId = d.DocumentId)"
+
     Public Sub New()
     End Sub
 
@@ -25,19 +28,30 @@ Public Class ReportsProcessor
     End Function
 
     Public Function GetFeeAndReceptionReportDocuments(criteria As FeeAndReceptionReportCriteria(Of FeeAndReceptionReportIntermediateItem)) As List(Of FeeAndReceptionReportIntermediateItem)
-        Throw New NotImplementedException()
+        Return Query(Of FeeAndReceptionReportIntermediateItem)(_FeeAndReceptionDocumentsSql(criteria, "d.DocumentId, d.DocumentNumber, d.Book, d.Page, d.RecordedDate, i.Name AS InstrumentName, " & DocumentFeesSql & " AS Fees"), criteria)
     End Function
 
     Public Function GetFeeAndReceptionReportDocumentIds(criteria As FeeAndReceptionReportCriteria(Of FeeAndReceptionReportIntermediateItem)) As List(Of Integer)
-        Throw New NotImplementedException()
+        Return Query(Of Integer)(_FeeAndReceptionDocumentsSql(criteria, "d.DocumentId"), criteria)
+    End Function
+
+    ''' <summary>The documents the criteria select; restricted ones only for a user holding view_res.</summary>
+    Private Function _FeeAndReceptionDocumentsSql(criteria As FeeAndReceptionReportCriteria(Of FeeAndReceptionReportIntermediateItem), columns As String) As String
+        Dim sql = "SELECT " & columns & " FROM Documents d LEFT JOIN Instruments i ON i.InstrumentId = d.InstrumentId WHERE (@RecordedDateStart IS NULL OR d.RecordedDate >= @RecordedDateStart) AND (@RecordedDateEnd IS NULL OR d.RecordedDate < date(@RecordedDateEnd, '+1 day'))"
+        If criteria.DepartmentIds?.Count > 0 Then sql &= " AND d.DepartmentId IN @DepartmentIds"
+        If criteria.InstrumentIds?.Count > 0 Then sql &= " AND d.InstrumentId IN @InstrumentIds"
+        If criteria.InstrumentGroupIds?.Count > 0 Then sql &= " AND i.InstrumentGroupId IN @InstrumentGroupIds"
+        If criteria.CustomerIds?.Count > 0 Then sql &= " AND d.CustomerId IN @CustomerIds"
+        If Not New SecurityProcessor(ConnectionString).IsUserAuthorized(criteria.UserId, "view_res") Then sql &= " AND d.IsRestricted = 0"
+        Return sql & " ORDER BY d.RecordedDate, d.DocumentNumber"
     End Function
 
     Public Function GetFeeAndReceptioniReportParties(criteria As PartyCriteria) As List(Of Party)
-        Throw New NotImplementedException()
+        Return New PartyProcessor(ConnectionString).GetPartiesByDocumentId(criteria)
     End Function
 
     Public Function GetFeeAndReceptionReportInstrumentSummaries(documentIds As List(Of Integer)) As List(Of FeeAndReceptionReportInstrumentSummary)
-        Throw New NotImplementedException()
+        Return Query(Of FeeAndReceptionReportInstrumentSummary)("SELECT d.InstrumentId, i.Name AS InstrumentName, COUNT(*) AS DocumentCount, SUM(" & DocumentFeesSql & ") AS FeeTotal FROM Documents d LEFT JOIN Instruments i ON i.InstrumentId = d.InstrumentId WHERE d.DocumentId IN @documentIds GROUP BY d.InstrumentId, i.Name ORDER BY i.Name", New With {documentIds})
     End Function
 
     Public Function GetReceiptAdjustmentReportItems(criteria As AdjustmentReportCriteria) As List(Of AdjustmentReportItem)

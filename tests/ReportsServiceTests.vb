@@ -4,6 +4,60 @@ Imports DocuProCommon.Reports.POCO
 Public Class ReportsServiceTests
     Private ReadOnly _db As New TestDatabase()
 
+    Private Function _SeedFeeAndReception() As FeeAndReceptionReportCriteria(Of FeeAndReceptionReportIntermediateItem)
+        _db.Run("INSERT INTO Users (UserId, UserName) VALUES (1, 'clerk'), (2, 'boss'); INSERT INTO UserSecurityKeys VALUES (2, 'view_res');
+            INSERT INTO Instruments (InstrumentId, Name) VALUES (1, 'Deed'), (2, 'Lien');
+            INSERT INTO Documents (DocumentId, DocumentNumber, DepartmentId, InstrumentId, RecordedDate, IsRestricted) VALUES (1, 'R-1', 1, 1, '2026-02-01 09:00:00', 0), (2, 'R-2', 1, 2, '2026-02-01 10:00:00', 1), (3, 'R-3', 1, 1, '2026-02-01 11:00:00', 0), (4, 'R-4', 2, 1, '2026-02-01 12:00:00', 0), (5, 'OLD', 1, 1, '2025-01-01', 0);
+            INSERT INTO Parties (DocumentId, PartyType, Name, IsPrimary) VALUES (1, 1, 'Smith,John', 1), (1, 1, 'Doe,Jane', 0), (1, 2, 'Bank,First', 1);
+            INSERT INTO Legals (DocumentId, Description) VALUES (1, 'Lot 4');
+            INSERT INTO RelatedDocuments VALUES (1, 5);
+            INSERT INTO Accounts (AccountId, Name, AccountType) VALUES (1, 'Recording', 1), (2, 'Surcharge', 1);
+            INSERT INTO FeeItems (FeeItemId, FeeStructureId, AccountId) VALUES (1, 1, 1), (2, 1, 2);
+            INSERT INTO Receipts (ReceiptId, IsVoid) VALUES (1, 0), (2, 1); INSERT INTO ReceiptItems (ReceiptItemId, ReceiptId, DocumentId) VALUES (1, 1, 1), (2, 2, 1), (3, 1, 3);
+            INSERT INTO ReceiptFeeItems (ReceiptItemId, FeeItemId, Amount) VALUES (1, 1, 10), (1, 2, 2), (2, 1, 50), (3, 1, 7)")
+        Return New FeeAndReceptionReportCriteria(Of FeeAndReceptionReportIntermediateItem) With {.UserId = 1, .RecordedDateStart = #2/1/2026#, .RecordedDateEnd = #2/1/2026#, .DepartmentIds = New List(Of Integer) From {1}, .TransposeFirstAndLastName = True, .TranspositionDeliminateCharachter = ","}
+    End Function
+
+    <Fact>
+    Public Sub FeeAndReceptionReport_FillsEachSectionFromItsFlag()
+        Dim criteria = _SeedFeeAndReception()
+        Dim service As New Services.ReportsService(_db.ConnectionString)
+        Assert.Null(service.GetFeeAndReceptionReportData(criteria).Legals)
+        criteria.ShowAccountBreakdown = True : criteria.ShowLegals = True : criteria.ShowRelatedDocuments = True : criteria.ShowAllParties = True
+        Dim data = service.GetFeeAndReceptionReportData(criteria)
+        Assert.Equal({"R-1", "R-3"}, data.Documents.Select(Function(d) d.DocumentNumber))
+        Assert.Equal({12D, 7D}, data.Documents.Select(Function(d) d.Fees))
+        Assert.Equal({"1 Recording 10", "1 Surcharge 2", "3 Recording 7"}, data.RevenueAccountsBreakdown.Select(Function(b) $"{b.DocumentId} {b.AccountName} {b.Amount:0}"))
+        Assert.Equal({"John Smith", "Jane Doe"}, data.Grantors.Select(Function(p) p.Name))
+        Assert.Equal("First Bank", data.Grantees.Single().Name)
+        Assert.Equal("Lot 4", data.Legals.Single().Description)
+        Assert.Equal("OLD", data.RelatedToDocuments.Single().RelatedDocumentNumber)
+        Assert.Empty(data.RelatedFromDocuments)
+        Dim summary = service.GetFeeAndReceptionReportInstrumentSummaries(service.GetFeeAndReceptionReportDocumentIds(criteria)).Single()
+        Assert.Equal("Deed 2 19", $"{summary.InstrumentName} {summary.DocumentCount} {summary.FeeTotal:0}")
+    End Sub
+
+    <Fact>
+    Public Sub FeeAndReceptionReport_PartyListsFollowShowAddressesAndShowAllParties()
+        Dim criteria = _SeedFeeAndReception()
+        Dim service As New Services.ReportsService(_db.ConnectionString)
+        For Each flags In {(True, True), (True, False), (False, True), (False, False)}
+            criteria.ShowAddresses = flags.Item1 : criteria.ShowAllParties = flags.Item2
+            Dim data = service.GetFeeAndReceptionReportData(criteria)
+            Assert.Equal(flags.Item1, data.PrimaryGrantors IsNot Nothing AndAlso data.PrimaryGrantees IsNot Nothing)
+            Assert.Equal(flags.Item2 AndAlso Not flags.Item1, data.Grantors IsNot Nothing AndAlso data.Grantees IsNot Nothing)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FeeAndReceptionReport_KeepsRestrictedDocumentsFromAUserWithoutViewRes()
+        Dim criteria = _SeedFeeAndReception()
+        Dim service As New Services.ReportsService(_db.ConnectionString)
+        Assert.Equal({1, 3}, service.GetFeeAndReceptionReportDocumentIds(criteria))
+        criteria.UserId = 2
+        Assert.Equal({1, 2, 3}, service.GetFeeAndReceptionReportDocumentIds(criteria))
+    End Sub
+
     <Fact>
     Public Sub RenewalReports_ReadOneByIdAndAListByIds()
         _db.Run("INSERT INTO BusinessRegistrations VALUES (1, 'Zephyr Feed', 'A. Owner', '1 Main', '2027-01-31'), (2, 'Acme Tack', 'B. Owner', '2 Main', NULL), (3, 'Other', NULL, NULL, NULL); INSERT INTO CPLs VALUES (7, 'C-7', 'Pat Smith', '3 Elm', '2027-03-01')")
