@@ -59,6 +59,14 @@ Public Class ReportsServiceTests
     End Sub
 
     <Fact>
+    Public Sub UserPrintsForm_ListsTrackedUsersAfterAnAllEntryWithTheUsersFormState()
+        _db.Run("INSERT INTO Users (UserId, UserName, TracksPrints) VALUES (1, 'zed', 1), (2, 'amy', 1), (3, 'off', 0); INSERT INTO Options VALUES ('rep_state_usrprnt', 2, 'x=1')")
+        Dim info = New Services.ReportsService(_db.ConnectionString).GetUserPrintsCriteriaFormInitializationInfo(2)
+        Assert.Equal({"All Users", "amy", "zed"}, info.UserFilters.Select(Function(u) u.DisplayText))
+        Assert.Equal("x=1", info.FormState)
+    End Sub
+
+    <Fact>
     Public Sub RenewalReports_ReadOneByIdAndAListByIds()
         _db.Run("INSERT INTO BusinessRegistrations VALUES (1, 'Zephyr Feed', 'A. Owner', '1 Main', '2027-01-31'), (2, 'Acme Tack', 'B. Owner', '2 Main', NULL), (3, 'Other', NULL, NULL, NULL); INSERT INTO CPLs VALUES (7, 'C-7', 'Pat Smith', '3 Elm', '2027-03-01')")
         Dim service As New Services.ReportsService(_db.ConnectionString)
