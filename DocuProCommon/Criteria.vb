@@ -29,23 +29,35 @@ Namespace Criteria
     End Class
 
     Public Class BookTypeCriteria
+        Public Property IncludeBlankEntry As Boolean
     End Class
 
     Public Class AssessorNumberCriteria
+        Public Property DocumentId As Integer
     End Class
 
     Public Class DocumentSearchCriteria(Of T)
+        Public Property DocumentIds As List(Of Integer)
+        Public Property DepartmentIds As List(Of Integer)
+        Public Property RecordedDateStart As Date?
+        Public Property RecordedDateEnd As Date?
         Public Property UseLongTimeFormat As Boolean
     End Class
 
     Public Class DocumentsRecordedCriteria
+        Public Property DepartmentIds As List(Of Integer)
+        Public Property RecordedDateStart As Date?
+        Public Property RecordedDateEnd As Date?
     End Class
 
     Public Class GetDocumentImagesCriteria
+        Public Property DocumentIds As List(Of Integer)
+        Public Property IncludePrivateImages As Boolean
     End Class
 
     Public Class PreviousDocumentCriteria
         Public Property CurrentDocumentNumber As String
+        Public Property DepartmentId As Integer?
     End Class
 
     Public Class PartyCriteria

@@ -1,9 +1,27 @@
 Namespace Entities
     Public Class DocumentEntity
         Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property Book As String
+        Public Property Page As String
+        Public Property VolCert As String
+        Public Property DepartmentId As Integer?
+        Public Property InstrumentId As Integer?
+        Public Property CustomerId As Integer?
+        Public Property RecordedDate As Date?
+        Public Property Notes As String
+        Public Property ReleasedBy As String
+        Public Property EPackageNumber As String
+        Public Property EPackageSequence As Integer?
+        Public Property UCCDescription As String
     End Class
 
     Public Class DocumentDatesAndDepartmentEntity
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property DepartmentId As Integer?
+        Public Property DepartmentName As String
+        Public Property RecordedDate As Date?
     End Class
 
     Public Class FeeItemEntity

@@ -90,36 +90,91 @@ Namespace POCO
     End Class
 
     Public Class AssessorNumber
+        Public Property AssessorNumberId As Integer
+        Public Property DocumentId As Integer
+        Public Property Number As String
     End Class
 
     Public Class AutoRollInfo
+        Public Property Book As String
+        Public Property Page As Integer
+        Public Property NextBook As String
+        Public Property NextAvailablePage As Integer
+        Public Property DidRoll As Boolean
     End Class
 
     Public Class BookType
+        Public Property BookTypeId As Integer
+        Public Property Name As String
+        Public Property IsAutoBook As Boolean
+        Public Property CurrentBook As String
+        Public Property NextAvailablePage As Integer = 1
+        Public Property AutoRoll As Boolean
+        Public Property AllowOverage As Boolean
+        Public Property MaxPages As Integer
+        Public Property IncrementType As Enums.IncrementTypes
     End Class
 
     Public Class BookTypeListItem
+        Public Property BookTypeId As Integer
+        Public Property Name As String
+        Public Property IsAutoBook As Boolean
+        Public Property CurrentBook As String
+        Public Property NextAvailablePage As Integer
     End Class
 
     Public Class DocumentClass
+        Public Property DocumentId As Integer
+        Public Property ClassId As Integer
+        Public Property Name As String
     End Class
 
     Public Class DocumentIDWithNumber
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
     End Class
 
     Public Class DocumentImage
+        Public Property ImageId As Integer
+        Public Property DocumentId As Integer
+        Public Property PageNumber As Integer
+        Public Property IsPrivate As Boolean
+        Public Property RelativePath As String
+        Public Property FileName As String
     End Class
 
     Public Class DocumentsGridDocument
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property Book As String
+        Public Property Page As String
+        Public Property VolCert As String
+        Public Property DepartmentName As String
+        Public Property InstrumentName As String
+        Public Property RecordedDate As Date?
+        Public Property RecordedTime As String
     End Class
 
     Public Class DocumentsGridDocumentQueryableItem
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property Book As String
+        Public Property Page As String
+        Public Property VolCert As String
+        Public Property DepartmentName As String
+        Public Property InstrumentName As String
+        Public Property RecordedDate As Date?
     End Class
 
     Public Class MinimalDocumentSearchResult
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
     End Class
 
     Public Class DocumentIdNumberRecordDate
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property RecordedDate As Date?
     End Class
 
     Public Class FieldOption

@@ -16,7 +16,8 @@ Public Class RelatedDocumentProcessor
         Throw New NotImplementedException()
     End Function
 
+    ''' <summary>True when a relation between the two documents is stored, in either direction.</summary>
     Public Function RelatedExists(documentId As Integer, relatedId As Integer) As Boolean
-        Throw New NotImplementedException()
+        Return QueryFirst(Of Boolean)("SELECT EXISTS(SELECT 1 FROM RelatedDocuments WHERE (DocumentId = @documentId AND RelatedDocumentId = @relatedId) OR (DocumentId = @relatedId AND RelatedDocumentId = @documentId))", New With {documentId, relatedId})
     End Function
 End Class
