@@ -1,5 +1,6 @@
 Namespace Arguments
     Public Class CalculatePublicPrintingFeeArgs
+        Public Property Pages As Integer
     End Class
 
     Public Class VoidAdjustmentArgs

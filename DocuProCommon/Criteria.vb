@@ -107,5 +107,8 @@ Namespace Criteria
     End Class
 
     Public Class PrintQueueCriteria
+        Public Property UserId As Integer?
+        Public Property Workstation As String
+        Public Property IsOpen As Boolean?
     End Class
 End Namespace

@@ -148,9 +148,18 @@ Namespace POCO
     End Class
 
     Public Class PrintQueue
+        Public Property PrintQueueId As Long
+        Public Property UserId As Integer
+        Public Property UserName As String
+        Public Property Workstation As String
+        Public Property CreatedDate As Date
+        Public Property IsOpen As Boolean
+        Public Property Total As Decimal
     End Class
 
     Public Class CanAccessPublicPrintingDepartmentResponse
+        Public Property CanAccess As Boolean
+        Public Property Reason As String
     End Class
 
     Public Class PublicPrintingOptionsInitializationInfo

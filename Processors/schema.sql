@@ -29,3 +29,12 @@ CREATE TABLE ReceiptInputs (ReceiptInputId INTEGER PRIMARY KEY, ReceiptItemId IN
 CREATE TABLE Transactions (TransactionId INTEGER PRIMARY KEY, ReceiptId INTEGER, CustomerId INTEGER, Amount REAL NOT NULL, PaymentTypeId INTEGER, CashDrawerId INTEGER, AccountId INTEGER, ReceiptAdjustmentTypeId INTEGER, TransactionDate TEXT, IsVoid INTEGER NOT NULL DEFAULT 0);
 CREATE TABLE CustomFieldGroups (CustomFieldGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
 CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId INTEGER, Name TEXT NOT NULL, DataType TEXT, SortOrder INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE MarriageStates (StateId INTEGER PRIMARY KEY, Name TEXT NOT NULL, Abbreviation TEXT NOT NULL);
+CREATE TABLE MarriageFieldTypes (MarriageFieldTypeId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
+CREATE TABLE MarriageStateFields (MarriageStateFieldId INTEGER PRIMARY KEY, StateId INTEGER NOT NULL, Context INTEGER NOT NULL, FieldName TEXT NOT NULL, MarriageFieldTypeId INTEGER, IsRequired INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE MarriageEndReasons (EndReasonId INTEGER PRIMARY KEY, Description TEXT NOT NULL);
+CREATE TABLE MarriageRaces (MarriageRaceId INTEGER PRIMARY KEY, Description TEXT NOT NULL);
+CREATE TABLE MarriageLicenses (MarriageLicenseId INTEGER PRIMARY KEY, MasterControlNumber TEXT);
+CREATE TABLE PrintQueues (PrintQueueId INTEGER PRIMARY KEY, UserId INTEGER, Workstation TEXT, CreatedDate TEXT, IsOpen INTEGER NOT NULL DEFAULT 1);
+CREATE TABLE PrintQueueItems (PrintQueueItemId INTEGER PRIMARY KEY, PrintQueueId INTEGER NOT NULL, DocumentId INTEGER, Pages INTEGER NOT NULL DEFAULT 0, Amount REAL NOT NULL DEFAULT 0);
+CREATE TABLE iDocExportLog (ExportLogId INTEGER PRIMARY KEY, StartedDate TEXT NOT NULL);
