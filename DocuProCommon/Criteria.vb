@@ -23,6 +23,10 @@ Namespace Criteria
     End Class
 
     Public Class InstrumentCriteria
+        Public Property DepartmentId As Integer?
+        Public Property InstrumentGroupId As Integer?
+        Public Property IncludeInitialEntry As Boolean
+        Public Property InitialEntryText As String
     End Class
 
     Public Class InstrumentGroupCriteria

@@ -1,4 +1,5 @@
 Imports DocuProCommon.Entities
+Imports DocuProCommon.Enums
 Imports DocuProCommon.POCO.Lookups
 
 Namespace POCO
@@ -9,21 +10,43 @@ Namespace POCO
     End Class
 
     Public Class Department
+        Public Property DepartmentId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean = True
+        Public Property ResetIncrementalAnnually As Boolean
+        Public Property IncrementalStartNumber As Integer = 1
+        Public Property NextAvailableDocumentNumber As Integer = 1
     End Class
 
     Public Class DepartmentListItem
+        Public Property DepartmentId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean
     End Class
 
     Public Class DepartmentInstrument
+        Public Property DepartmentId As Integer
+        Public Property InstrumentId As Integer
+        Public Property FeeStructureId As Integer?
     End Class
 
     Public Class AssociatedInstrument
+        Public Property AssociatedToId As Integer
+        Public Property InstrumentId As Integer
+        Public Property InstrumentName As String
     End Class
 
     Public Class ReportDefinition
+        Public Property ReportDefinitionId As Integer
+        Public Property Name As String
+        Public Property ReportType As ReportTypes
     End Class
 
     Public Class InstrumentForm
+        Public Property InstrumentId As Integer
+        Public Property ReportType As ReportTypes
+        Public Property ReportDefinitionId As Integer
+        Public Property ReportName As String
     End Class
 
     Public Class FeeStructure

@@ -1,3 +1,4 @@
+' A department's own option rows are the Options rows whose key begins with "department_{id}_".
 Public Class DepartmentProcessor
     Inherits ProcessorBase
 
@@ -9,31 +10,37 @@ Public Class DepartmentProcessor
     End Sub
 
     Public Function DeleteDepartmentAlongWithOptions(departmentId As Integer) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        If QueryFirst(Of Integer)("SELECT COUNT(*) FROM Documents WHERE DepartmentId = @departmentId", New With {departmentId}) > 0 Then
+            Return New List(Of ValidationItem) From {New ValidationItem("DepartmentId", "Documents are recorded in this department; it cannot be deleted.")}
+        End If
+        Dim optionPrefix = "department_" & departmentId & "_"
+        Execute("DELETE FROM Options WHERE substr(OptionKey, 1, length(@optionPrefix)) = @optionPrefix; DELETE FROM DepartmentInstruments WHERE DepartmentId = @departmentId; DELETE FROM Departments WHERE DepartmentId = @departmentId", New With {departmentId, optionPrefix})
+        Return New List(Of ValidationItem)
     End Function
 
     Public Function GetDepartment(departmentId As Integer) As Department
-        Throw New NotImplementedException()
+        Return QueryFirst(Of Department)("SELECT * FROM Departments WHERE DepartmentId = @departmentId", New With {departmentId})
     End Function
 
     Public Function GetDepartmentsList() As List(Of DepartmentListItem)
-        Throw New NotImplementedException()
+        Return Query(Of DepartmentListItem)("SELECT DepartmentId, Name, IsActive FROM Departments ORDER BY Name")
     End Function
 
     Public Function GetDepartmentName(departmentId As Integer) As String
-        Throw New NotImplementedException()
+        Return QueryFirst(Of String)("SELECT Name FROM Departments WHERE DepartmentId = @departmentId", New With {departmentId})
     End Function
 
     Public Function GetDepartmentsThatResetIncrementalAnnually() As List(Of String)
-        Throw New NotImplementedException()
+        Return Query(Of String)("SELECT Name FROM Departments WHERE ResetIncrementalAnnually = 1 ORDER BY Name")
     End Function
 
     Public Function GetFeeStructureForDepartmentAndInstrument(departmentId As Integer, instrumentId As Integer) As FeeStructure
-        Throw New NotImplementedException()
+        Return QueryFirst(Of FeeStructure)("SELECT f.* FROM FeeStructures f JOIN DepartmentInstruments di ON di.FeeStructureId = f.FeeStructureId WHERE di.DepartmentId = @departmentId AND di.InstrumentId = @instrumentId", New With {departmentId, instrumentId})
     End Function
 
+    ''' <summary>A department never reset (no year recorded) counts as reset in an earlier year.</summary>
     Public Sub ResetNextAvailableDocumentNumberForApplicableDepartments()
-        Throw New NotImplementedException()
+        Execute("UPDATE Departments SET NextAvailableDocumentNumber = IncrementalStartNumber, LastIncrementalResetYear = @year WHERE ResetIncrementalAnnually = 1 AND (LastIncrementalResetYear IS NULL OR LastIncrementalResetYear < @year)", New With {.year = Date.Today.Year})
     End Sub
 
     Public Function GetDepartmentsForSelection(criteria As DepartmentCriteria) As List(Of StandardComboBoxItem)
@@ -43,6 +50,20 @@ Public Class DepartmentProcessor
     End Function
 
     Public Function SaveDepartment(department As Department, doValidation As Boolean) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim problems As New List(Of ValidationItem)
+        If doValidation Then
+            If String.IsNullOrWhiteSpace(department.Name) Then
+                problems.Add(New ValidationItem("Name", "A name is required."))
+            ElseIf QueryFirst(Of Integer)("SELECT COUNT(*) FROM Departments WHERE Name = @Name COLLATE NOCASE AND DepartmentId <> @DepartmentId", department) > 0 Then
+                problems.Add(New ValidationItem("Name", "Another department already has this name."))
+            End If
+            If problems.Count > 0 Then Return problems
+        End If
+        If department.DepartmentId = 0 Then
+            department.DepartmentId = Insert("INSERT INTO Departments (Name, IsActive, ResetIncrementalAnnually, IncrementalStartNumber, NextAvailableDocumentNumber) VALUES (@Name, @IsActive, @ResetIncrementalAnnually, @IncrementalStartNumber, @NextAvailableDocumentNumber)", department)
+        Else
+            Execute("UPDATE Departments SET Name = @Name, IsActive = @IsActive, ResetIncrementalAnnually = @ResetIncrementalAnnually, IncrementalStartNumber = @IncrementalStartNumber, NextAvailableDocumentNumber = @NextAvailableDocumentNumber WHERE DepartmentId = @DepartmentId", department)
+        End If
+        Return problems
     End Function
 End Class

@@ -57,18 +57,18 @@ Public Class ReportsProcessor
     End Function
 
     Public Function GetReportDefinitionComboBoxItemsByReportType(reportType As ReportTypes) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Return ComboBoxItems("SELECT ReportDefinitionId AS Value, Name AS DisplayText FROM ReportDefinitions WHERE ReportType = @reportType", New With {reportType}, False)
     End Function
 
     Public Function GetReportName(reportDefinitionId As Integer) As String
-        Throw New NotImplementedException()
+        Return QueryFirst(Of String)("SELECT Name FROM ReportDefinitions WHERE ReportDefinitionId = @reportDefinitionId", New With {reportDefinitionId})
     End Function
 
     Public Function GetReportTypeForReportDefinition(reportDefinitionId As Integer) As ReportTypes
-        Throw New NotImplementedException()
+        Return QueryFirst(Of ReportTypes)("SELECT ReportType FROM ReportDefinitions WHERE ReportDefinitionId = @reportDefinitionId", New With {reportDefinitionId})
     End Function
 
     Public Sub RemoveSubdefinitionRecordsForReport(subDefinitionIdsToRemove As List(Of Integer))
-        Throw New NotImplementedException()
+        Execute("DELETE FROM ReportSubdefinitions WHERE ReportSubdefinitionId IN @subDefinitionIdsToRemove", New With {subDefinitionIdsToRemove})
     End Sub
 End Class

@@ -29,3 +29,14 @@ CREATE TABLE ReceiptInputs (ReceiptInputId INTEGER PRIMARY KEY, ReceiptItemId IN
 CREATE TABLE Transactions (TransactionId INTEGER PRIMARY KEY, ReceiptId INTEGER, CustomerId INTEGER, Amount REAL NOT NULL, PaymentTypeId INTEGER, CashDrawerId INTEGER, AccountId INTEGER, ReceiptAdjustmentTypeId INTEGER, TransactionDate TEXT, IsVoid INTEGER NOT NULL DEFAULT 0);
 CREATE TABLE CustomFieldGroups (CustomFieldGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
 CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId INTEGER, Name TEXT NOT NULL, DataType TEXT, SortOrder INTEGER NOT NULL DEFAULT 0);
+ALTER TABLE Departments ADD COLUMN ResetIncrementalAnnually INTEGER NOT NULL DEFAULT 0;
+ALTER TABLE Departments ADD COLUMN IncrementalStartNumber INTEGER NOT NULL DEFAULT 1;
+ALTER TABLE Departments ADD COLUMN NextAvailableDocumentNumber INTEGER NOT NULL DEFAULT 1;
+ALTER TABLE Departments ADD COLUMN LastIncrementalResetYear INTEGER;
+ALTER TABLE Instruments ADD COLUMN IsDocumentType INTEGER NOT NULL DEFAULT 0;
+ALTER TABLE Instruments ADD COLUMN UsesAutoBook INTEGER NOT NULL DEFAULT 0;
+CREATE TABLE BookTypeInstruments (BookTypeId INTEGER NOT NULL, InstrumentId INTEGER NOT NULL);
+CREATE TABLE CustomFieldGroupInstruments (CustomFieldGroupId INTEGER NOT NULL, InstrumentId INTEGER NOT NULL);
+CREATE TABLE ReportDefinitions (ReportDefinitionId INTEGER PRIMARY KEY, Name TEXT NOT NULL, ReportType INTEGER NOT NULL);
+CREATE TABLE ReportSubdefinitions (ReportSubdefinitionId INTEGER PRIMARY KEY, ReportDefinitionId INTEGER NOT NULL);
+CREATE TABLE InstrumentForms (InstrumentId INTEGER NOT NULL, ReportType INTEGER NOT NULL, ReportDefinitionId INTEGER NOT NULL);
