@@ -59,3 +59,14 @@ CREATE TABLE MarriageLicenses (MarriageLicenseId INTEGER PRIMARY KEY, MasterCont
 CREATE TABLE PrintQueues (PrintQueueId INTEGER PRIMARY KEY, UserId INTEGER, Workstation TEXT, CreatedDate TEXT, IsOpen INTEGER NOT NULL DEFAULT 1);
 CREATE TABLE PrintQueueItems (PrintQueueItemId INTEGER PRIMARY KEY, PrintQueueId INTEGER NOT NULL, DocumentId INTEGER, Pages INTEGER NOT NULL DEFAULT 0, Amount REAL NOT NULL DEFAULT 0);
 CREATE TABLE iDocExportLog (ExportLogId INTEGER PRIMARY KEY, StartedDate TEXT NOT NULL);
+ALTER TABLE Departments ADD COLUMN ResetIncrementalAnnually INTEGER NOT NULL DEFAULT 0;
+ALTER TABLE Departments ADD COLUMN IncrementalStartNumber INTEGER NOT NULL DEFAULT 1;
+ALTER TABLE Departments ADD COLUMN NextAvailableDocumentNumber INTEGER NOT NULL DEFAULT 1;
+ALTER TABLE Departments ADD COLUMN LastIncrementalResetYear INTEGER;
+ALTER TABLE Instruments ADD COLUMN IsDocumentType INTEGER NOT NULL DEFAULT 0;
+ALTER TABLE Instruments ADD COLUMN UsesAutoBook INTEGER NOT NULL DEFAULT 0;
+CREATE TABLE BookTypeInstruments (BookTypeId INTEGER NOT NULL, InstrumentId INTEGER NOT NULL);
+CREATE TABLE CustomFieldGroupInstruments (CustomFieldGroupId INTEGER NOT NULL, InstrumentId INTEGER NOT NULL);
+CREATE TABLE ReportDefinitions (ReportDefinitionId INTEGER PRIMARY KEY, Name TEXT NOT NULL, ReportType INTEGER NOT NULL);
+CREATE TABLE ReportSubdefinitions (ReportSubdefinitionId INTEGER PRIMARY KEY, ReportDefinitionId INTEGER NOT NULL);
+CREATE TABLE InstrumentForms (InstrumentId INTEGER NOT NULL, ReportType INTEGER NOT NULL, ReportDefinitionId INTEGER NOT NULL);
