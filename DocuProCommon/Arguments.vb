@@ -3,5 +3,6 @@ Namespace Arguments
     End Class
 
     Public Class VoidAdjustmentArgs
+        Public Property ReceiptId As Integer
     End Class
 End Namespace

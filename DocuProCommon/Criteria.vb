@@ -89,6 +89,8 @@ Namespace Criteria
     End Class
 
     Public Class TransactionCriteria
+        Public Property StartDate As Date
+        Public Property EndDate As Date
     End Class
 
     Public Class MarriageEndReasonCriteria

@@ -19,15 +19,41 @@ Namespace Entities
     End Class
 
     Public Class ReceiptEntity
+        Public Property ReceiptId As Integer
+        Public Property ReceiptNumber As Integer
+        Public Property ReceiptType As Enums.ReceiptTypes = Enums.ReceiptTypes.Standard
+        Public Property CustomerId As Integer?
+        Public Property UserId As Integer?
+        Public Property Workstation As String
+        Public Property ReceiptDate As Date?
+        Public Property IsVoid As Boolean
+        Public Property PoaId As Integer?
+        Public Property ReceiptItems As List(Of POCO.SupportReceiptItemGridItem)
     End Class
 
     Public Class ReceiptInputEntity
+        Public Property ReceiptInputId As Integer
+        Public Property ReceiptItemId As Integer
+        Public Property FeeInputId As Integer
+        Public Property Quantity As Decimal
     End Class
 
     Public Class EventLogReceiptDetailsEntity
+        Public Property EventLogReceiptDetailId As Integer
+        Public Property ReceiptId As Integer
+        Public Property UserId As Integer?
+        Public Property EventDate As Date?
+        Public Property Description As String
     End Class
 
     Public Class ReceiptItemReturnToEntity
+        Public Property ReceiptItemReturnToId As Integer
+        Public Property ReceiptItemId As Integer
+        Public Property Name As String
+        Public Property Address As String
+        Public Property City As String
+        Public Property State As String
+        Public Property Zip As String
     End Class
 
     Public Class DashboardEntity

@@ -63,15 +63,42 @@ Namespace POCO
     End Class
 
     Public Class AdjustmentReceipt
+        Public Property ReceiptId As Integer
+        Public Property ReceiptNumber As Integer
+        Public Property ReceiptDate As Date?
+        Public Property CustomerId As Integer?
+        Public Property UserId As Integer?
+        Public Property ReceiptAdjustmentTypeId As Integer
+        Public Property AdjustmentTypeName As String
+        Public Property Amount As Decimal
+        Public Property PaymentTypeId As Integer?
+        Public Property CashDrawerId As Integer?
+        Public Property IsVoid As Boolean
     End Class
 
     Public Class FeeItemAsReceiptItem
+        Public Property ReceiptItemId As Integer
+        Public Property FeeItemId As Integer
+        Public Property Name As String
+        Public Property Quantity As Decimal?
+        Public Property Amount As Decimal
     End Class
 
     Public Class ReceiptFeeItemBreakdown
+        Public Property FeeItemId As Integer
+        Public Property Name As String
+        Public Property AccountId As Integer?
+        Public Property Amount As Decimal
     End Class
 
     Public Class VoidTransactionInfo
+        Public Property TransactionId As Integer
+        Public Property Amount As Decimal
+        Public Property PaymentTypeId As Integer?
+        Public Property CashDrawerId As Integer?
+        Public Property AccountId As Integer?
+        Public Property TransactionDate As Date?
+        Public Property IsVoid As Boolean
     End Class
 
     Public Class SupportReceiptDetails
@@ -81,12 +108,34 @@ Namespace POCO
     End Class
 
     Public Class SupportReceiptDetailsGridItem
+        Public Property ReceiptId As Integer
+        Public Property ReceiptNumber As Integer
+        Public Property ReceiptType As Enums.ReceiptTypes
+        Public Property ReceiptDate As Date?
+        Public Property CustomerName As String
+        Public Property UserName As String
+        Public Property Workstation As String
+        Public Property IsVoid As Boolean
+        Public Property Total As Decimal
     End Class
 
     Public Class SupportTransactionGridItem
+        Public Property TransactionId As Integer
+        Public Property TransactionDate As Date?
+        Public Property Amount As Decimal
+        Public Property PaymentType As String
+        Public Property CashDrawer As String
+        Public Property Account As String
+        Public Property IsVoid As Boolean
     End Class
 
     Public Class SupportReceiptItemGridItem
+        Public Property ReceiptItemId As Integer
+        Public Property DocumentId As Integer?
+        Public Property DocumentNumber As String
+        Public Property FeeStructureId As Integer?
+        Public Property FeeStructureName As String
+        Public Property Amount As Decimal
     End Class
 
     Public Class AssessorNumber

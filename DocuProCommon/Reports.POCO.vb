@@ -40,6 +40,9 @@ Namespace Reports.POCO
     End Class
 
     Public Class RevenueAccountAdjustmentReportItem
+        Public Property AccountId As Integer
+        Public Property AccountName As String
+        Public Property Total As Decimal
     End Class
 
     Public Class BirthDeathRecordsData

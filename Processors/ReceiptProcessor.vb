@@ -141,86 +141,125 @@ Public Class ReceiptProcessor
     End Function
 
     Public Function GetReceiptById(receiptId As Integer) As ReceiptEntity
-        Throw New NotImplementedException()
+        Dim receipt = QueryFirst(Of ReceiptEntity)("SELECT * FROM Receipts WHERE ReceiptId = @receiptId", New With {receiptId})
+        If receipt IsNot Nothing Then receipt.ReceiptItems = GetSupportReceiptItemsForReceipt(receiptId)
+        Return receipt
     End Function
 
     Public Sub UpdateReceipt(ByRef receipt As ReceiptEntity)
-        Throw New NotImplementedException()
+        Execute("UPDATE Receipts SET ReceiptNumber = @ReceiptNumber, ReceiptType = @ReceiptType, CustomerId = @CustomerId, UserId = @UserId, Workstation = @Workstation, ReceiptDate = @ReceiptDate, IsVoid = @IsVoid, PoaId = @PoaId WHERE ReceiptId = @ReceiptId", receipt)
     End Sub
 
     Public Sub AddEventLogReceiptDetail(receiptEvent As EventLogReceiptDetailsEntity)
-        Throw New NotImplementedException()
+        receiptEvent.EventLogReceiptDetailId = Insert("INSERT INTO EventLogReceiptDetails (ReceiptId, UserId, EventDate, Description) VALUES (@ReceiptId, @UserId, COALESCE(@EventDate, datetime('now', 'localtime')), @Description)", receiptEvent)
     End Sub
 
     Public Function DoesPoaHaveReceipt(poaId As Integer) As Boolean
-        Throw New NotImplementedException()
+        Return QueryFirst(Of Integer)("SELECT COUNT(*) FROM Receipts WHERE PoaId = @poaId", New With {poaId}) > 0
     End Function
 
+    ''' <summary>With reverseAutoNumber, the receipt's number is issued again next when it was the last one issued.</summary>
     Public Sub DeleteReceipt(receiptId As Integer, reverseAutoNumber As Boolean)
-        Throw New NotImplementedException()
+        If reverseAutoNumber Then Execute("UPDATE ReceiptNumbers SET LastReceiptNumber = LastReceiptNumber - 1 WHERE LastReceiptNumber = (SELECT ReceiptNumber FROM Receipts WHERE ReceiptId = @receiptId)", New With {receiptId})
+        Dim ofItems = " WHERE ReceiptItemId IN (SELECT ReceiptItemId FROM ReceiptItems WHERE ReceiptId = @receiptId);"
+        Execute("DELETE FROM ReceiptItemReturnTos" & ofItems & "DELETE FROM ReceiptFeeItems" & ofItems & "DELETE FROM ReceiptInputs" & ofItems &
+                "DELETE FROM ReceiptItems WHERE ReceiptId = @receiptId; DELETE FROM Transactions WHERE ReceiptId = @receiptId; DELETE FROM Receipts WHERE ReceiptId = @receiptId", New With {receiptId})
     End Sub
 
     Public Sub DeleteExistingPoaTransactions(poaId As Integer)
-        Throw New NotImplementedException()
+        Execute("DELETE FROM Transactions WHERE PoaId = @poaId AND NOT EXISTS (SELECT * FROM Receipts WHERE PoaId = @poaId)", New With {poaId})
     End Sub
 
     Public Function GetFeeItemIDsUsedForReceiptItem(receiptItemID As Integer) As List(Of Integer)
-        Throw New NotImplementedException()
+        Return Query(Of Integer)("SELECT DISTINCT FeeItemId FROM ReceiptFeeItems WHERE ReceiptItemId = @receiptItemId ORDER BY FeeItemId", New With {.receiptItemId = receiptItemID})
     End Function
 
     Public Function GetFeeInputsForReceipt(receiptItemId As Long) As List(Of ReceiptInputEntity)
-        Throw New NotImplementedException()
+        Return Query(Of ReceiptInputEntity)("SELECT * FROM ReceiptInputs WHERE ReceiptItemId = @receiptItemId ORDER BY ReceiptInputId", New With {receiptItemId})
     End Function
 
     Public Function GetFeeItemsToBeViewedAsReceiptLineItems(receiptId As Object) As List(Of FeeItemAsReceiptItem)
-        Throw New NotImplementedException()
+        Return Query(Of FeeItemAsReceiptItem)("SELECT rf.ReceiptItemId, rf.FeeItemId, fi.Name, inp.Quantity, rf.Amount FROM ReceiptFeeItems rf JOIN FeeItems fi ON fi.FeeItemId = rf.FeeItemId LEFT JOIN ReceiptInputs inp ON inp.ReceiptItemId = rf.ReceiptItemId AND inp.FeeInputId = fi.FeeInputId " &
+                                              "WHERE fi.ShowAsReceiptItem = 1 AND rf.ReceiptItemId IN (SELECT ReceiptItemId FROM ReceiptItems WHERE ReceiptId = @receiptId) ORDER BY rf.ReceiptItemId, fi.Name", New With {receiptId})
     End Function
 
+    ''' <summary>Accounts whose only unvoided transactions in the period are adjustments, with their totals.</summary>
     Public Function GetAccountsWithAdjustmentsOnlySummary(criteria As TransactionCriteria) As List(Of RevenueAccountAdjustmentReportItem)
-        Throw New NotImplementedException()
+        Return Query(Of RevenueAccountAdjustmentReportItem)("SELECT t.AccountId, a.Name AS AccountName, SUM(t.Amount) AS Total FROM Transactions t JOIN Accounts a ON a.AccountId = t.AccountId WHERE " & InPeriod & " GROUP BY t.AccountId, a.Name HAVING COUNT(t.ReceiptAdjustmentTypeId) = COUNT(*) ORDER BY a.Name", criteria)
     End Function
 
     Public Function GetAdjustmentReceipt(receiptId As Long) As AdjustmentReceipt
-        Throw New NotImplementedException()
+        Return QueryFirst(Of AdjustmentReceipt)("SELECT r.ReceiptId, r.ReceiptNumber, r.ReceiptDate, r.CustomerId, r.UserId, r.IsVoid, t.ReceiptAdjustmentTypeId, rat.Name AS AdjustmentTypeName, t.Amount, t.PaymentTypeId, t.CashDrawerId FROM Receipts r " &
+                                                "JOIN Transactions t ON t.ReceiptId = r.ReceiptId AND t.ReceiptAdjustmentTypeId IS NOT NULL LEFT JOIN ReceiptAdjustmentTypes rat ON rat.ReceiptAdjustmentTypeId = t.ReceiptAdjustmentTypeId WHERE r.ReceiptId = @receiptId", New With {receiptId})
     End Function
 
     Public Function GetAdjustmentTotal(criteria As TransactionCriteria) As Decimal
-        Throw New NotImplementedException()
+        Return QueryFirst(Of Decimal)("SELECT COALESCE(SUM(t.Amount), 0.0) FROM Transactions t WHERE t.ReceiptAdjustmentTypeId IS NOT NULL AND " & InPeriod, criteria)
     End Function
 
     Public Function GetReceiptReportFeeItems(receiptID As Integer) As List(Of ReceiptFeeItemBreakdown)
-        Throw New NotImplementedException()
+        Return Query(Of ReceiptFeeItemBreakdown)("SELECT fi.FeeItemId, fi.Name, fi.AccountId, SUM(rf.Amount) AS Amount FROM ReceiptFeeItems rf JOIN ReceiptItems ri ON ri.ReceiptItemId = rf.ReceiptItemId JOIN FeeItems fi ON fi.FeeItemId = rf.FeeItemId " &
+                                                 "WHERE ri.ReceiptId = @receiptId GROUP BY fi.FeeItemId, fi.Name, fi.AccountId ORDER BY fi.Name", New With {.receiptId = receiptID})
     End Function
 
     Public Function GetReceiptTransactionsInfo(receiptId As Integer) As List(Of VoidTransactionInfo)
-        Throw New NotImplementedException()
+        Return Query(Of VoidTransactionInfo)("SELECT * FROM Transactions WHERE ReceiptId = @receiptId ORDER BY TransactionId", New With {receiptId})
     End Function
 
     Public Function GetReceiptTypes(includeBlankEntryFirst As Boolean) As List(Of String)
-        Throw New NotImplementedException()
+        Dim names = [Enum].GetNames(GetType(ReceiptTypes)).ToList()
+        If includeBlankEntryFirst Then names.Insert(0, "")
+        Return names
     End Function
 
     Public Function GetSupportReceiptDetails(receiptId As Long) As SupportReceiptDetailsGridItem
-        Throw New NotImplementedException()
+        Return QueryFirst(Of SupportReceiptDetailsGridItem)("SELECT r.ReceiptId, r.ReceiptNumber, r.ReceiptType, r.ReceiptDate, c.Name AS CustomerName, u.UserName, r.Workstation, r.IsVoid, (SELECT COALESCE(SUM(Amount), 0.0) FROM Transactions WHERE ReceiptId = r.ReceiptId AND IsVoid = 0) AS Total " &
+                                                            "FROM Receipts r LEFT JOIN Customers c ON c.CustomerId = r.CustomerId LEFT JOIN Users u ON u.UserId = r.UserId WHERE r.ReceiptId = @receiptId", New With {receiptId})
     End Function
 
     Public Function GetSupportTransactionItemsForReciept(receiptId As Long) As List(Of SupportTransactionGridItem)
-        Throw New NotImplementedException()
+        Return Query(Of SupportTransactionGridItem)("SELECT t.TransactionId, t.TransactionDate, t.Amount, p.Name AS PaymentType, cd.Name AS CashDrawer, a.Name AS Account, t.IsVoid FROM Transactions t LEFT JOIN PaymentTypes p ON p.PaymentTypeId = t.PaymentTypeId " &
+                                                    "LEFT JOIN CashDrawers cd ON cd.CashDrawerId = t.CashDrawerId LEFT JOIN Accounts a ON a.AccountId = t.AccountId WHERE t.ReceiptId = @receiptId ORDER BY t.TransactionId", New With {receiptId})
     End Function
 
     Public Function GetSupportReceiptItemsForReceipt(receiptId As Long) As List(Of SupportReceiptItemGridItem)
-        Throw New NotImplementedException()
+        Return Query(Of SupportReceiptItemGridItem)("SELECT ri.ReceiptItemId, ri.DocumentId, d.DocumentNumber, ri.FeeStructureId, fs.Name AS FeeStructureName, (SELECT COALESCE(SUM(Amount), 0.0) FROM ReceiptFeeItems WHERE ReceiptItemId = ri.ReceiptItemId) AS Amount " &
+                                                    "FROM ReceiptItems ri LEFT JOIN Documents d ON d.DocumentId = ri.DocumentId LEFT JOIN FeeStructures fs ON fs.FeeStructureId = ri.FeeStructureId WHERE ri.ReceiptId = @receiptId ORDER BY ri.ReceiptItemId", New With {receiptId})
     End Function
 
     Public Function GetVoidReceipt(receiptId As Integer) As AdjustmentReceipt
-        Throw New NotImplementedException()
+        Return GetAdjustmentReceipt(receiptId)
     End Function
 
+    ''' <summary>Stores an adjustment receipt, with the next receipt number, and its transaction to the adjustment type's account.</summary>
     Public Function SaveReceiptAdjustment(adjustment As AdjustmentReceipt, userId As Integer, workstation As String) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items As New List(Of ValidationItem)
+        Dim type = QueryFirst(Of Object)("SELECT AccountId, AffectsCash FROM ReceiptAdjustmentTypes WHERE ReceiptAdjustmentTypeId = @ReceiptAdjustmentTypeId", New With {adjustment.ReceiptAdjustmentTypeId})
+        If type Is Nothing Then items.Add(New ValidationItem("ReceiptAdjustmentTypeId", "An adjustment type is required."))
+        If adjustment.Amount = 0 Then items.Add(New ValidationItem("Amount", "The amount cannot be zero."))
+        If type IsNot Nothing AndAlso CBool(type.AffectsCash) Then
+            If adjustment.PaymentTypeId.GetValueOrDefault() = 0 Then items.Add(New ValidationItem("PaymentTypeId", "A payment type is required."))
+            If adjustment.CashDrawerId.GetValueOrDefault() = 0 Then items.Add(New ValidationItem("CashDrawerId", "A cash drawer is required."))
+        End If
+        If items.Count > 0 Then Return items
+
+        adjustment.UserId = userId
+        adjustment.ReceiptNumber = NextReceiptNumber()
+        adjustment.ReceiptId = Insert("INSERT INTO Receipts (ReceiptNumber, ReceiptType, CustomerId, UserId, Workstation, ReceiptDate) VALUES (@ReceiptNumber, @ReceiptType, @CustomerId, @userId, @workstation, COALESCE(@ReceiptDate, datetime('now', 'localtime')))",
+                                      New With {adjustment.ReceiptNumber, .ReceiptType = ReceiptTypes.Adjustment, adjustment.CustomerId, userId, workstation, adjustment.ReceiptDate})
+        Execute("INSERT INTO Transactions (ReceiptId, CustomerId, Amount, PaymentTypeId, CashDrawerId, AccountId, ReceiptAdjustmentTypeId, TransactionDate) SELECT ReceiptId, CustomerId, @Amount, @PaymentTypeId, @CashDrawerId, @AccountId, @ReceiptAdjustmentTypeId, ReceiptDate FROM Receipts WHERE ReceiptId = @ReceiptId",
+                New With {adjustment.Amount, adjustment.PaymentTypeId, adjustment.CashDrawerId, .AccountId = type.AccountId, adjustment.ReceiptAdjustmentTypeId, adjustment.ReceiptId})
+        Return items
     End Function
 
     Public Sub VoidAdjustmentAndRelatedTransactions(args As VoidAdjustmentArgs)
-        Throw New NotImplementedException()
+        Execute("UPDATE Receipts SET IsVoid = 1 WHERE ReceiptId = @ReceiptId; UPDATE Transactions SET IsVoid = 1 WHERE ReceiptId = @ReceiptId", args)
     End Sub
+
+    Private Const InPeriod As String = "t.IsVoid = 0 AND t.TransactionDate >= @StartDate AND t.TransactionDate < date(@EndDate, '+1 day')"
+
+    ''' <summary>Issues the next receipt number; the counter starts from the highest number already on a receipt.</summary>
+    Private Function NextReceiptNumber() As Integer
+        Return QueryFirst(Of Integer)("INSERT INTO ReceiptNumbers SELECT (SELECT COALESCE(MAX(ReceiptNumber), 0) FROM Receipts) WHERE NOT EXISTS (SELECT * FROM ReceiptNumbers); UPDATE ReceiptNumbers SET LastReceiptNumber = LastReceiptNumber + 1; SELECT LastReceiptNumber FROM ReceiptNumbers")
+    End Function
 End Class

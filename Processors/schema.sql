@@ -29,3 +29,10 @@ CREATE TABLE ReceiptInputs (ReceiptInputId INTEGER PRIMARY KEY, ReceiptItemId IN
 CREATE TABLE Transactions (TransactionId INTEGER PRIMARY KEY, ReceiptId INTEGER, CustomerId INTEGER, Amount REAL NOT NULL, PaymentTypeId INTEGER, CashDrawerId INTEGER, AccountId INTEGER, ReceiptAdjustmentTypeId INTEGER, TransactionDate TEXT, IsVoid INTEGER NOT NULL DEFAULT 0);
 CREATE TABLE CustomFieldGroups (CustomFieldGroupId INTEGER PRIMARY KEY, Name TEXT NOT NULL);
 CREATE TABLE CustomFields (CustomFieldId INTEGER PRIMARY KEY, CustomFieldGroupId INTEGER, Name TEXT NOT NULL, DataType TEXT, SortOrder INTEGER NOT NULL DEFAULT 0);
+CREATE TABLE ReceiptFeeItems (ReceiptFeeItemId INTEGER PRIMARY KEY, ReceiptItemId INTEGER NOT NULL, FeeItemId INTEGER NOT NULL, Amount REAL NOT NULL DEFAULT 0);
+CREATE TABLE EventLogReceiptDetails (EventLogReceiptDetailId INTEGER PRIMARY KEY, ReceiptId INTEGER NOT NULL, UserId INTEGER, EventDate TEXT, Description TEXT);
+CREATE TABLE ReceiptItemReturnTos (ReceiptItemReturnToId INTEGER PRIMARY KEY, ReceiptItemId INTEGER NOT NULL, Name TEXT, Address TEXT, City TEXT, State TEXT, Zip TEXT);
+CREATE TABLE ReceiptNumbers (LastReceiptNumber INTEGER NOT NULL);
+ALTER TABLE FeeItems ADD COLUMN ShowAsReceiptItem INTEGER NOT NULL DEFAULT 0;
+ALTER TABLE Receipts ADD COLUMN PoaId INTEGER;
+ALTER TABLE Transactions ADD COLUMN PoaId INTEGER;
