@@ -70,3 +70,10 @@ CREATE TABLE CustomFieldGroupInstruments (CustomFieldGroupId INTEGER NOT NULL, I
 CREATE TABLE ReportDefinitions (ReportDefinitionId INTEGER PRIMARY KEY, Name TEXT NOT NULL, ReportType INTEGER NOT NULL);
 CREATE TABLE ReportSubdefinitions (ReportSubdefinitionId INTEGER PRIMARY KEY, ReportDefinitionId INTEGER NOT NULL);
 CREATE TABLE InstrumentForms (InstrumentId INTEGER NOT NULL, ReportType INTEGER NOT NULL, ReportDefinitionId INTEGER NOT NULL);
+CREATE TABLE ReceiptFeeItems (ReceiptFeeItemId INTEGER PRIMARY KEY, ReceiptItemId INTEGER NOT NULL, FeeItemId INTEGER NOT NULL, Amount REAL NOT NULL DEFAULT 0);
+CREATE TABLE EventLogReceiptDetails (EventLogReceiptDetailId INTEGER PRIMARY KEY, ReceiptId INTEGER NOT NULL, UserId INTEGER, EventDate TEXT, Description TEXT);
+CREATE TABLE ReceiptItemReturnTos (ReceiptItemReturnToId INTEGER PRIMARY KEY, ReceiptItemId INTEGER NOT NULL, Name TEXT, Address TEXT, City TEXT, State TEXT, Zip TEXT);
+CREATE TABLE ReceiptNumbers (LastReceiptNumber INTEGER NOT NULL);
+ALTER TABLE FeeItems ADD COLUMN ShowAsReceiptItem INTEGER NOT NULL DEFAULT 0;
+ALTER TABLE Receipts ADD COLUMN PoaId INTEGER;
+ALTER TABLE Transactions ADD COLUMN PoaId INTEGER;
