@@ -15,27 +15,42 @@ Public MustInherit Class ProcessorBase
 
     Protected Function Query(Of T)(sql As String, Optional param As Object = Nothing) As List(Of T)
         Using connection As New SqliteConnection(ConnectionString)
-            Return connection.Query(Of T)(sql, param).ToList()
+            Return connection.Query(Of T)(sql, _Parameters(sql, param)).ToList()
         End Using
     End Function
 
     Protected Function QueryFirst(Of T)(sql As String, Optional param As Object = Nothing) As T
         Using connection As New SqliteConnection(ConnectionString)
-            Return connection.QueryFirstOrDefault(Of T)(sql, param)
+            Return connection.QueryFirstOrDefault(Of T)(sql, _Parameters(sql, param))
         End Using
     End Function
 
     Protected Function Execute(sql As String, Optional param As Object = Nothing) As Integer
         Using connection As New SqliteConnection(ConnectionString)
-            Return connection.Execute(sql, param)
+            Return connection.Execute(sql, _Parameters(sql, param))
         End Using
     End Function
 
     ''' <summary>Runs an INSERT and gives the new row's id.</summary>
     Protected Function Insert(sql As String, Optional param As Object = Nothing) As Integer
         Using connection As New SqliteConnection(ConnectionString)
-            Return connection.ExecuteScalar(Of Integer)(sql & "; SELECT last_insert_rowid();", param)
+            Return connection.ExecuteScalar(Of Integer)(sql & "; SELECT last_insert_rowid();", _Parameters(sql, param))
         End Using
+    End Function
+
+    ''' <summary>
+    ''' VB merges anonymous types whose member names differ only in case, so a member can reach Dapper
+    ''' spelled otherwise than the SQL spells it, and SQLite matches parameter names exactly. The
+    ''' members of an anonymous type are therefore passed under the SQL's own spelling.
+    ''' </summary>
+    Private Shared Function _Parameters(sql As String, param As Object) As Object
+        If param Is Nothing OrElse Not param.GetType().Name.Contains("AnonymousType") Then Return param
+        Dim parameters As New DynamicParameters()
+        For Each member In param.GetType().GetProperties()
+            Dim spelled = Text.RegularExpressions.Regex.Match(sql, "(?<=@)" & member.Name & "\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
+            parameters.Add(If(spelled.Success, spelled.Value, member.Name), member.GetValue(param))
+        Next
+        Return parameters
     End Function
 
     ''' <summary>Rows of Value and DisplayText, ordered by display text, with an optional first entry.</summary>
