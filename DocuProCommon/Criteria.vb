@@ -25,29 +25,45 @@ Namespace Criteria
     End Class
 
     Public Class InstrumentCriteria
+        Public Property DepartmentId As Integer?
+        Public Property InstrumentGroupId As Integer?
+        Public Property IncludeInitialEntry As Boolean
+        Public Property InitialEntryText As String
     End Class
 
     Public Class InstrumentGroupCriteria
     End Class
 
     Public Class BookTypeCriteria
+        Public Property IncludeBlankEntry As Boolean
     End Class
 
     Public Class AssessorNumberCriteria
+        Public Property DocumentId As Integer
     End Class
 
     Public Class DocumentSearchCriteria(Of T)
+        Public Property DocumentIds As List(Of Integer)
+        Public Property DepartmentIds As List(Of Integer)
+        Public Property RecordedDateStart As Date?
+        Public Property RecordedDateEnd As Date?
         Public Property UseLongTimeFormat As Boolean
     End Class
 
     Public Class DocumentsRecordedCriteria
+        Public Property DepartmentIds As List(Of Integer)
+        Public Property RecordedDateStart As Date?
+        Public Property RecordedDateEnd As Date?
     End Class
 
     Public Class GetDocumentImagesCriteria
+        Public Property DocumentIds As List(Of Integer)
+        Public Property IncludePrivateImages As Boolean
     End Class
 
     Public Class PreviousDocumentCriteria
         Public Property CurrentDocumentNumber As String
+        Public Property DepartmentId As Integer?
     End Class
 
     Public Class PartyCriteria
@@ -91,6 +107,8 @@ Namespace Criteria
     End Class
 
     Public Class TransactionCriteria
+        Public Property StartDate As Date
+        Public Property EndDate As Date
     End Class
 
     Public Class MarriageEndReasonCriteria
@@ -109,5 +127,8 @@ Namespace Criteria
     End Class
 
     Public Class PrintQueueCriteria
+        Public Property UserId As Integer?
+        Public Property Workstation As String
+        Public Property IsOpen As Boolean?
     End Class
 End Namespace

@@ -1,4 +1,5 @@
 Imports DocuProCommon.Entities
+Imports DocuProCommon.Enums
 Imports DocuProCommon.POCO.Lookups
 
 Namespace POCO
@@ -14,21 +15,43 @@ Namespace POCO
     End Class
 
     Public Class Department
+        Public Property DepartmentId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean = True
+        Public Property ResetIncrementalAnnually As Boolean
+        Public Property IncrementalStartNumber As Integer = 1
+        Public Property NextAvailableDocumentNumber As Integer = 1
     End Class
 
     Public Class DepartmentListItem
+        Public Property DepartmentId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean
     End Class
 
     Public Class DepartmentInstrument
+        Public Property DepartmentId As Integer
+        Public Property InstrumentId As Integer
+        Public Property FeeStructureId As Integer?
     End Class
 
     Public Class AssociatedInstrument
+        Public Property AssociatedToId As Integer
+        Public Property InstrumentId As Integer
+        Public Property InstrumentName As String
     End Class
 
     Public Class ReportDefinition
+        Public Property ReportDefinitionId As Integer
+        Public Property Name As String
+        Public Property ReportType As ReportTypes
     End Class
 
     Public Class InstrumentForm
+        Public Property InstrumentId As Integer
+        Public Property ReportType As ReportTypes
+        Public Property ReportDefinitionId As Integer
+        Public Property ReportName As String
     End Class
 
     Public Class FeeStructure
@@ -68,15 +91,42 @@ Namespace POCO
     End Class
 
     Public Class AdjustmentReceipt
+        Public Property ReceiptId As Integer
+        Public Property ReceiptNumber As Integer
+        Public Property ReceiptDate As Date?
+        Public Property CustomerId As Integer?
+        Public Property UserId As Integer?
+        Public Property ReceiptAdjustmentTypeId As Integer
+        Public Property AdjustmentTypeName As String
+        Public Property Amount As Decimal
+        Public Property PaymentTypeId As Integer?
+        Public Property CashDrawerId As Integer?
+        Public Property IsVoid As Boolean
     End Class
 
     Public Class FeeItemAsReceiptItem
+        Public Property ReceiptItemId As Integer
+        Public Property FeeItemId As Integer
+        Public Property Name As String
+        Public Property Quantity As Decimal?
+        Public Property Amount As Decimal
     End Class
 
     Public Class ReceiptFeeItemBreakdown
+        Public Property FeeItemId As Integer
+        Public Property Name As String
+        Public Property AccountId As Integer?
+        Public Property Amount As Decimal
     End Class
 
     Public Class VoidTransactionInfo
+        Public Property TransactionId As Integer
+        Public Property Amount As Decimal
+        Public Property PaymentTypeId As Integer?
+        Public Property CashDrawerId As Integer?
+        Public Property AccountId As Integer?
+        Public Property TransactionDate As Date?
+        Public Property IsVoid As Boolean
     End Class
 
     Public Class SupportReceiptDetails
@@ -86,45 +136,122 @@ Namespace POCO
     End Class
 
     Public Class SupportReceiptDetailsGridItem
+        Public Property ReceiptId As Integer
+        Public Property ReceiptNumber As Integer
+        Public Property ReceiptType As Enums.ReceiptTypes
+        Public Property ReceiptDate As Date?
+        Public Property CustomerName As String
+        Public Property UserName As String
+        Public Property Workstation As String
+        Public Property IsVoid As Boolean
+        Public Property Total As Decimal
     End Class
 
     Public Class SupportTransactionGridItem
+        Public Property TransactionId As Integer
+        Public Property TransactionDate As Date?
+        Public Property Amount As Decimal
+        Public Property PaymentType As String
+        Public Property CashDrawer As String
+        Public Property Account As String
+        Public Property IsVoid As Boolean
     End Class
 
     Public Class SupportReceiptItemGridItem
+        Public Property ReceiptItemId As Integer
+        Public Property DocumentId As Integer?
+        Public Property DocumentNumber As String
+        Public Property FeeStructureId As Integer?
+        Public Property FeeStructureName As String
+        Public Property Amount As Decimal
     End Class
 
     Public Class AssessorNumber
+        Public Property AssessorNumberId As Integer
+        Public Property DocumentId As Integer
+        Public Property Number As String
     End Class
 
     Public Class AutoRollInfo
+        Public Property Book As String
+        Public Property Page As Integer
+        Public Property NextBook As String
+        Public Property NextAvailablePage As Integer
+        Public Property DidRoll As Boolean
     End Class
 
     Public Class BookType
+        Public Property BookTypeId As Integer
+        Public Property Name As String
+        Public Property IsAutoBook As Boolean
+        Public Property CurrentBook As String
+        Public Property NextAvailablePage As Integer = 1
+        Public Property AutoRoll As Boolean
+        Public Property AllowOverage As Boolean
+        Public Property MaxPages As Integer
+        Public Property IncrementType As Enums.IncrementTypes
     End Class
 
     Public Class BookTypeListItem
+        Public Property BookTypeId As Integer
+        Public Property Name As String
+        Public Property IsAutoBook As Boolean
+        Public Property CurrentBook As String
+        Public Property NextAvailablePage As Integer
     End Class
 
     Public Class DocumentClass
+        Public Property DocumentId As Integer
+        Public Property ClassId As Integer
+        Public Property Name As String
     End Class
 
     Public Class DocumentIDWithNumber
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
     End Class
 
     Public Class DocumentImage
+        Public Property ImageId As Integer
+        Public Property DocumentId As Integer
+        Public Property PageNumber As Integer
+        Public Property IsPrivate As Boolean
+        Public Property RelativePath As String
+        Public Property FileName As String
     End Class
 
     Public Class DocumentsGridDocument
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property Book As String
+        Public Property Page As String
+        Public Property VolCert As String
+        Public Property DepartmentName As String
+        Public Property InstrumentName As String
+        Public Property RecordedDate As Date?
+        Public Property RecordedTime As String
     End Class
 
     Public Class DocumentsGridDocumentQueryableItem
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property Book As String
+        Public Property Page As String
+        Public Property VolCert As String
+        Public Property DepartmentName As String
+        Public Property InstrumentName As String
+        Public Property RecordedDate As Date?
     End Class
 
     Public Class MinimalDocumentSearchResult
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
     End Class
 
     Public Class DocumentIdNumberRecordDate
+        Public Property DocumentId As Integer
+        Public Property DocumentNumber As String
+        Public Property RecordedDate As Date?
     End Class
 
     Public Class FieldOption
@@ -184,9 +311,18 @@ Namespace POCO
     End Class
 
     Public Class PrintQueue
+        Public Property PrintQueueId As Long
+        Public Property UserId As Integer
+        Public Property UserName As String
+        Public Property Workstation As String
+        Public Property CreatedDate As Date
+        Public Property IsOpen As Boolean
+        Public Property Total As Decimal
     End Class
 
     Public Class CanAccessPublicPrintingDepartmentResponse
+        Public Property CanAccess As Boolean
+        Public Property Reason As String
     End Class
 
     Public Class PublicPrintingOptionsInitializationInfo

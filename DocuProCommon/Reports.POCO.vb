@@ -74,6 +74,9 @@ Namespace Reports.POCO
     End Class
 
     Public Class RevenueAccountAdjustmentReportItem
+        Public Property AccountId As Integer
+        Public Property AccountName As String
+        Public Property Total As Decimal
     End Class
 
     Public Class BirthDeathRecordsData
