@@ -59,6 +59,22 @@ Public Class ReportsServiceTests
     End Sub
 
     <Fact>
+    Public Sub FeeAndReceptionAndTractIndexForms_ReadTheirOptionsAndLists()
+        _db.Run("INSERT INTO Users (UserId, UserName) VALUES (4, 'clerk'); INSERT INTO UserSecurityKeys VALUES (4, 'view_res'); INSERT INTO Departments (DepartmentId, Name) VALUES (1, 'Land'), (2, 'Vital'); INSERT INTO UserDepartments VALUES (4, 2); INSERT INTO Customers (CustomerId, Name) VALUES (1, 'Title Co'); INSERT INTO Options VALUES ('county_name', NULL, 'Lake'), ('show_volcert', NULL, '1'), ('legal_custom1_label', NULL, 'Tract')")
+        Dim service As New Services.ReportsService(_db.ConnectionString)
+        Dim info As DocuProCommon.Reports.InitializationInfo.FeeAndReceptionReportFormInitializationInfo = service.GetFeeAndReceptionReportFormInitializationInfo(4, "server", "records")
+        Assert.Equal("Lake", info.CountyName)
+        Assert.True(info.AuthorizedToViewRestrictedDocuments)
+        Assert.False(info.IsLicensedForExtendedFieldsModule)
+        Assert.Equal("Vital", info.Departments.Single().DisplayText)
+        Assert.Equal("Title Co", info.Customers.Single().DisplayText)
+        Assert.Equal("Book Page Tract", $"{info.BookLabel} {info.PageLabel} {info.LegalsSubreportInitializationInfo.CustomLabel1}")
+        Dim tract = service.GetTractIndexReportInitializationInfo()
+        Assert.True(tract.ShowVolCert)
+        Assert.Equal("Vol/Cert", tract.VolCertLabelText)
+    End Sub
+
+    <Fact>
     Public Sub UserPrintsForm_ListsTrackedUsersAfterAnAllEntryWithTheUsersFormState()
         _db.Run("INSERT INTO Users (UserId, UserName, TracksPrints) VALUES (1, 'zed', 1), (2, 'amy', 1), (3, 'off', 0); INSERT INTO Options VALUES ('rep_state_usrprnt', 2, 'x=1')")
         Dim info = New Services.ReportsService(_db.ConnectionString).GetUserPrintsCriteriaFormInitializationInfo(2)
