@@ -8,10 +8,14 @@ Namespace Entities
 
     Public Class FeeItemEntity
         Inherits POCO.FeeItem
+        Public Property FeeInputCode As String
+        Public Property ExportLineNumber As Integer
     End Class
 
     Public Class FeeStructureEntity
         Inherits POCO.FeeStructure
+        Public Property FeeItems As New List(Of FeeItemEntity)
+        Public Property ExportLineNumber As Integer
     End Class
 
     Public Class FeeInputEntity

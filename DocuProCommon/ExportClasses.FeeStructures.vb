@@ -5,5 +5,7 @@ Namespace ExportClasses.FeeStructures
     End Class
 
     Public Class FeeInputExport
+        Public Property Name As String
+        Public Property Code As String
     End Class
 End Namespace

@@ -49,12 +49,25 @@ Namespace POCO
     End Class
 
     Public Class PaymentType
+        Public Property PaymentTypeId As Integer
+        Public Property Name As String
+        Public Property IsCash As Boolean
+        Public Property IsRefund As Boolean
+        Public Property RequiresReference As Boolean
+        Public Property IsActive As Boolean = True
     End Class
 
     Public Class CashDrawer
+        Public Property CashDrawerId As Integer
+        Public Property Name As String
+        Public Property IsActive As Boolean = True
     End Class
 
     Public Class ReceiptAdjustmentType
+        Public Property ReceiptAdjustmentTypeId As Integer
+        Public Property Name As String
+        Public Property AccountId As Integer?
+        Public Property AffectsCash As Boolean
     End Class
 
     Public Class DeleteModelThatCanBeMadeInactiveResult

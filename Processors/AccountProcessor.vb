@@ -13,6 +13,6 @@ Public Class AccountProcessor
     End Function
 
     Public Function GetAccountsForSelection(criteria As AccountCriteria) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Return ComboBoxItems("SELECT AccountId AS Value, Name AS DisplayText FROM Accounts WHERE (@IncludeInactive OR IsActive = 1) AND (@RevenueAccountTypeFilter IS NULL OR AccountType = @RevenueAccountTypeFilter)", criteria, criteria.IncludeInitialEntry, criteria.InitialEntryText)
     End Function
 End Class

@@ -8,136 +8,216 @@ Public Class ReceiptProcessor
         MyBase.New(connectionString)
     End Sub
 
+    ''' <summary>Adds each structure, then each item under the new structure whose ExportLineNumber the item carries, with its fee input found by code.</summary>
     Public Sub AddFeeStructureEntities(feeStructureEntities As List(Of FeeStructureEntity))
-        Throw New NotImplementedException()
+        Dim newIds As New Dictionary(Of Integer, Integer)
+        For Each feeStructure In feeStructureEntities
+            feeStructure.FeeStructureId = Insert("INSERT INTO FeeStructures (Name, IsActive) VALUES (@Name, @IsActive)", feeStructure)
+            newIds(feeStructure.ExportLineNumber) = feeStructure.FeeStructureId
+        Next
+        For Each item In feeStructureEntities.SelectMany(Function(s) s.FeeItems)
+            item.FeeStructureId = newIds(item.ExportLineNumber)
+            item.FeeInputId = QueryFirst(Of Integer?)("SELECT FeeInputId FROM FeeInputs WHERE Code = @FeeInputCode", item)
+            item.FeeItemId = Insert("INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive)", item)
+        Next
     End Sub
 
     Public Sub AddMissingFeeInputsFromFeeStructureImport(feeInputsToAdd As List(Of FeeInputExport))
-        Throw New NotImplementedException()
+        Execute("INSERT INTO FeeInputs (Name, Code) VALUES (@Name, @Code)", feeInputsToAdd)
     End Sub
 
     Public Function ConvertFeeInputCodeToName(feeInputCode As Char) As String
-        Throw New NotImplementedException()
+        Return If(QueryFirst(Of String)("SELECT Name FROM FeeInputs WHERE Code = @feeInputCode", New With {.feeInputCode = CStr(feeInputCode)}), "")
     End Function
 
     Public Function DeleteCashDrawer(cashDrawerId As Integer) As DeleteModelThatCanBeMadeInactiveResult
-        Throw New NotImplementedException()
+        Return DeleteOrMakeInactive("CashDrawers", "CashDrawerId", cashDrawerId, "SELECT COUNT(*) FROM Transactions WHERE CashDrawerId = @rowId")
     End Function
 
     Public Function DeleteFeeInput(feeInputId As Integer, feeInputCode As String) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        If QueryFirst(Of Integer)("SELECT COUNT(*) FROM FeeItems WHERE FeeInputId = @feeInputId", New With {feeInputId}) > 0 Then
+            Return New List(Of ValidationItem) From {New ValidationItem("FeeInputId", $"Fee input '{feeInputCode}' is used by fee items and can't be deleted.")}
+        End If
+        Execute("DELETE FROM FeeInputs WHERE FeeInputId = @feeInputId", New With {feeInputId})
+        Return New List(Of ValidationItem)
     End Function
 
     Public Function DeleteFeeStructure(feeStructureId As Integer) As DeleteModelThatCanBeMadeInactiveResult
-        Throw New NotImplementedException()
+        Dim result = DeleteOrMakeInactive("FeeStructures", "FeeStructureId", feeStructureId, "SELECT (SELECT COUNT(*) FROM DepartmentInstruments WHERE FeeStructureId = @rowId) + (SELECT COUNT(*) FROM ReceiptItems WHERE FeeStructureId = @rowId)")
+        If result.WasDeleted Then Execute("DELETE FROM FeeItems WHERE FeeStructureId = @feeStructureId", New With {feeStructureId})
+        Return result
     End Function
 
     Public Function DeletePaymentType(paymentTypeID As Integer) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        If QueryFirst(Of Integer)("SELECT COUNT(*) FROM Transactions WHERE PaymentTypeId = @paymentTypeId", New With {.paymentTypeId = paymentTypeID}) > 0 Then
+            Return New List(Of ValidationItem) From {New ValidationItem("PaymentTypeId", "This payment type is used by transactions and can't be deleted.")}
+        End If
+        Execute("DELETE FROM PaymentTypes WHERE PaymentTypeId = @paymentTypeId", New With {.paymentTypeId = paymentTypeID})
+        Return New List(Of ValidationItem)
     End Function
 
     Public Sub DeleteReceiptAdjustmentType(receiptAdjustmentTypeID As Integer)
-        Throw New NotImplementedException()
+        Execute("DELETE FROM ReceiptAdjustmentTypes WHERE ReceiptAdjustmentTypeId = @receiptAdjustmentTypeId", New With {.receiptAdjustmentTypeId = receiptAdjustmentTypeID})
     End Sub
 
     Public Function GetCashDrawers(criteria As CashDrawerCriteria) As List(Of CashDrawer)
-        Throw New NotImplementedException()
+        Return Query(Of CashDrawer)("SELECT * FROM CashDrawers WHERE (@IncludeInactive OR IsActive = 1) ORDER BY Name", criteria)
     End Function
 
     Public Function GetCashDrawersForSelection(criteria As CashDrawerCriteria) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Return ComboBoxItems("SELECT CashDrawerId AS Value, Name AS DisplayText FROM CashDrawers WHERE (@IncludeInactive OR IsActive = 1)", criteria, False)
     End Function
 
     Public Function GetCashPaymentTypeID() As Integer
-        Throw New NotImplementedException()
+        Return QueryFirst(Of Integer)("SELECT PaymentTypeId FROM PaymentTypes WHERE IsCash = 1 ORDER BY PaymentTypeId")
     End Function
 
     Public Function GetPaymentTypes(criteria As PaymentTypeCriteria) As List(Of PaymentType)
-        Throw New NotImplementedException()
+        Return Query(Of PaymentType)("SELECT * FROM PaymentTypes WHERE (@OnlyIncludeFlaggedAsRefund = 0 OR IsRefund = 1) ORDER BY Name", criteria)
     End Function
 
     Public Function GetPaymentTypesForSelection(criteria As PaymentTypeCriteria) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Return ComboBoxItems("SELECT PaymentTypeId AS Value, Name AS DisplayText FROM PaymentTypes WHERE IsActive = 1 AND (@OnlyIncludeFlaggedAsRefund = 0 OR IsRefund = 1)", criteria, criteria.IncludeInitialEntry, criteria.InitialEntryText)
     End Function
 
     Public Function GetFeeInputs() As List(Of FeeInput)
-        Throw New NotImplementedException()
+        Return Query(Of FeeInput)("SELECT * FROM FeeInputs ORDER BY Name")
     End Function
 
     Public Function GetFeeStructures() As List(Of FeeStructure)
-        Throw New NotImplementedException()
+        Return Query(Of FeeStructure)("SELECT * FROM FeeStructures ORDER BY Name")
     End Function
 
     Public Function GetCustomFieldsForSelection(includeBlankEntry As Boolean) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Return ComboBoxItems("SELECT CustomFieldId AS Value, Name AS DisplayText FROM CustomFields", Nothing, includeBlankEntry)
     End Function
 
     Public Function GetFeeInputsForExport(feeStructureIds As List(Of Integer)) As List(Of FeeInputExport)
-        Throw New NotImplementedException()
+        Return Query(Of FeeInputExport)("SELECT DISTINCT i.Name, i.Code FROM FeeInputs i JOIN FeeItems f ON f.FeeInputId = i.FeeInputId WHERE f.FeeStructureId IN @feeStructureIds ORDER BY i.Code", New With {feeStructureIds})
     End Function
 
+    ''' <summary>The structures numbered by ExportLineNumber from 1, each with its items carrying that number and their fee input's code.</summary>
     Public Function GetFeeStructuresForExport(feeStructureIds As List(Of Integer)) As List(Of FeeStructureEntity)
-        Throw New NotImplementedException()
+        Dim structures = Query(Of FeeStructureEntity)("SELECT * FROM FeeStructures WHERE FeeStructureId IN @feeStructureIds ORDER BY Name", New With {feeStructureIds})
+        Dim items = Query(Of FeeItemEntity)("SELECT f.*, i.Code AS FeeInputCode FROM FeeItems f LEFT JOIN FeeInputs i ON i.FeeInputId = f.FeeInputId WHERE f.FeeStructureId IN @feeStructureIds ORDER BY f.FeeItemId", New With {feeStructureIds})
+        For index = 0 To structures.Count - 1
+            Dim feeStructure = structures(index)
+            feeStructure.ExportLineNumber = index + 1
+            feeStructure.FeeItems = items.Where(Function(i) i.FeeStructureId = feeStructure.FeeStructureId).ToList()
+            feeStructure.FeeItems.ForEach(Sub(i) i.ExportLineNumber = feeStructure.ExportLineNumber)
+        Next
+        Return structures
     End Function
 
     Public Function GetFeeInputEntity(feeInputId As Integer) As FeeInputEntity
-        Throw New NotImplementedException()
+        Return QueryFirst(Of FeeInputEntity)("SELECT * FROM FeeInputs WHERE FeeInputId = @feeInputId", New With {feeInputId})
     End Function
 
     Public Function GetMatchingFeeStructures(feeStructureNamesToFind As List(Of String)) As List(Of String)
-        Throw New NotImplementedException()
+        Return Query(Of String)("SELECT Name FROM FeeStructures WHERE Name IN @feeStructureNamesToFind", New With {feeStructureNamesToFind})
     End Function
 
     Public Function GetReceiptAdjustmentTypes(criteria As ReceiptAdjustmentTypeCriteria) As List(Of ReceiptAdjustmentType)
-        Throw New NotImplementedException()
+        Return Query(Of ReceiptAdjustmentType)("SELECT * FROM ReceiptAdjustmentTypes ORDER BY Name")
     End Function
 
     Public Function GetReceiptAdjustmentTypesForSelection(criteria As ReceiptAdjustmentTypeCriteria) As List(Of StandardComboBoxItem)
-        Throw New NotImplementedException()
+        Return ComboBoxItems("SELECT ReceiptAdjustmentTypeId AS Value, Name AS DisplayText FROM ReceiptAdjustmentTypes", Nothing, criteria.IncludeInitialEntry)
     End Function
 
     Public Function GetUnmatchedFeeInputs(feeInputCodesToCheck As List(Of String)) As List(Of String)
-        Throw New NotImplementedException()
+        Dim known = Query(Of String)("SELECT Code FROM FeeInputs WHERE Code IN @feeInputCodesToCheck", New With {feeInputCodesToCheck})
+        Return feeInputCodesToCheck.Except(known).ToList()
     End Function
 
     Public Function IsReferenceRequiredForPaymentType(paymentTypeId As Integer) As Boolean
-        Throw New NotImplementedException()
+        Return QueryFirst(Of Boolean)("SELECT RequiresReference FROM PaymentTypes WHERE PaymentTypeId = @paymentTypeId", New With {paymentTypeId})
     End Function
 
     Public Function IsRevenueAccountSetupForAdjustmentType(adjustmentTypeId As Integer) As Boolean
-        Throw New NotImplementedException()
+        Return QueryFirst(Of Integer)("SELECT COUNT(*) FROM ReceiptAdjustmentTypes t JOIN Accounts a ON a.AccountId = t.AccountId WHERE t.ReceiptAdjustmentTypeId = @adjustmentTypeId AND a.AccountType = @revenue", New With {adjustmentTypeId, .revenue = RevenueAccountTypes.Revenue}) > 0
     End Function
 
     Public Function SaveCashDrawer(cashDrawer As CashDrawer, doValidation As Boolean) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items = If(doValidation, ValidateRequiredAndUnique("CashDrawers", "CashDrawerId", cashDrawer.CashDrawerId, "Name", cashDrawer.Name), New List(Of ValidationItem))
+        If items.Count = 0 Then cashDrawer.CashDrawerId = InsertOrUpdate(cashDrawer.CashDrawerId, "INSERT INTO CashDrawers (Name, IsActive) VALUES (@Name, @IsActive)", "UPDATE CashDrawers SET Name = @Name, IsActive = @IsActive WHERE CashDrawerId = @CashDrawerId", cashDrawer)
+        Return items
     End Function
 
     Public Function SaveFeeInput(ByRef feeInput As FeeInput, doValidation As Boolean) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items As New List(Of ValidationItem)
+        If doValidation Then
+            If String.IsNullOrWhiteSpace(feeInput.Name) Then items.Add(New ValidationItem("Name", "Name is required."))
+            If feeInput.Code Is Nothing OrElse feeInput.Code.Length <> 1 OrElse Not Char.IsLetter(feeInput.Code(0)) Then
+                items.Add(New ValidationItem("Code", "Code must be one letter."))
+            Else
+                items.AddRange(ValidateRequiredAndUnique("FeeInputs", "FeeInputId", feeInput.FeeInputId, "Code", feeInput.Code))
+            End If
+        End If
+        If items.Count = 0 Then feeInput.FeeInputId = InsertOrUpdate(feeInput.FeeInputId, "INSERT INTO FeeInputs (Name, Code) VALUES (@Name, @Code)", "UPDATE FeeInputs SET Name = @Name, Code = @Code WHERE FeeInputId = @FeeInputId", feeInput)
+        Return items
     End Function
 
     Public Function SaveFeeItem(feeItem As FeeItem, doValidation As Boolean) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items = If(doValidation, ValidateFeeItem(feeItem), New List(Of ValidationItem))
+        If items.Count = 0 Then feeItem.FeeItemId = InsertOrUpdate(feeItem.FeeItemId, "INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive)", "UPDATE FeeItems SET FeeStructureId = @FeeStructureId, Name = @Name, FeeInputId = @FeeInputId, Amount = @Amount, AccountId = @AccountId, IsActive = @IsActive WHERE FeeItemId = @FeeItemId", feeItem)
+        Return items
     End Function
 
     Public Function SaveFeeStructure(feeStructure As FeeStructure, doValidation As Boolean) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items = If(doValidation, ValidateRequiredAndUnique("FeeStructures", "FeeStructureId", feeStructure.FeeStructureId, "Name", feeStructure.Name), New List(Of ValidationItem))
+        If items.Count = 0 Then feeStructure.FeeStructureId = InsertOrUpdate(feeStructure.FeeStructureId, "INSERT INTO FeeStructures (Name, IsActive) VALUES (@Name, @IsActive)", "UPDATE FeeStructures SET Name = @Name, IsActive = @IsActive WHERE FeeStructureId = @FeeStructureId", feeStructure)
+        Return items
     End Function
 
     Public Function SavePaymentType(paymentType As PaymentType, doValidation As Boolean) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items = If(doValidation, ValidateRequiredAndUnique("PaymentTypes", "PaymentTypeId", paymentType.PaymentTypeId, "Name", paymentType.Name), New List(Of ValidationItem))
+        If items.Count = 0 Then paymentType.PaymentTypeId = InsertOrUpdate(paymentType.PaymentTypeId, "INSERT INTO PaymentTypes (Name, IsCash, IsRefund, RequiresReference, IsActive) VALUES (@Name, @IsCash, @IsRefund, @RequiresReference, @IsActive)", "UPDATE PaymentTypes SET Name = @Name, IsCash = @IsCash, IsRefund = @IsRefund, RequiresReference = @RequiresReference, IsActive = @IsActive WHERE PaymentTypeId = @PaymentTypeId", paymentType)
+        Return items
     End Function
 
     Public Function SaveReceiptAdjustmentType(receiptAdjustmentType As ReceiptAdjustmentType, doValidation As Boolean) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items = If(doValidation, ValidateRequiredAndUnique("ReceiptAdjustmentTypes", "ReceiptAdjustmentTypeId", receiptAdjustmentType.ReceiptAdjustmentTypeId, "Name", receiptAdjustmentType.Name), New List(Of ValidationItem))
+        If items.Count = 0 Then receiptAdjustmentType.ReceiptAdjustmentTypeId = InsertOrUpdate(receiptAdjustmentType.ReceiptAdjustmentTypeId, "INSERT INTO ReceiptAdjustmentTypes (Name, AccountId, AffectsCash) VALUES (@Name, @AccountId, @AffectsCash)", "UPDATE ReceiptAdjustmentTypes SET Name = @Name, AccountId = @AccountId, AffectsCash = @AffectsCash WHERE ReceiptAdjustmentTypeId = @ReceiptAdjustmentTypeId", receiptAdjustmentType)
+        Return items
     End Function
 
     Public Sub UpdateFeeItemActiveStatus(feeItemId As Integer, isActive As Boolean)
-        Throw New NotImplementedException()
+        Execute("UPDATE FeeItems SET IsActive = @isActive WHERE FeeItemId = @feeItemId", New With {feeItemId, isActive})
     End Sub
 
     Public Function ValidateFeeItem(feeItem As FeeItem) As List(Of ValidationItem)
-        Throw New NotImplementedException()
+        Dim items As New List(Of ValidationItem)
+        If QueryFirst(Of Integer)("SELECT COUNT(*) FROM FeeStructures WHERE FeeStructureId = @FeeStructureId", feeItem) = 0 Then items.Add(New ValidationItem("FeeStructureId", "The fee item needs a fee structure."))
+        If QueryFirst(Of Integer)("SELECT COUNT(*) FROM Accounts WHERE AccountId = @AccountId AND AccountType = @revenue", New With {feeItem.AccountId, .revenue = RevenueAccountTypes.Revenue}) = 0 Then items.Add(New ValidationItem("AccountId", "The fee item needs a revenue account."))
+        If feeItem.Amount < 0 Then items.Add(New ValidationItem("Amount", "The amount can't be below zero."))
+        Return items
+    End Function
+
+    ''' <summary>A ValidationItem when the value is blank or another row of the table already has it.</summary>
+    Private Function ValidateRequiredAndUnique(table As String, idColumn As String, id As Integer, column As String, value As String) As List(Of ValidationItem)
+        Dim items As New List(Of ValidationItem)
+        If String.IsNullOrWhiteSpace(value) Then
+            items.Add(New ValidationItem(column, $"{column} is required."))
+        ElseIf QueryFirst(Of Integer)($"SELECT COUNT(*) FROM {table} WHERE {column} = @value AND {idColumn} <> @rowId", New With {value, .rowId = id}) > 0 Then
+            items.Add(New ValidationItem(column, $"{column} '{value}' is already used."))
+        End If
+        Return items
+    End Function
+
+    ''' <summary>Inserts the row when id is 0, else updates it; gives the row's id.</summary>
+    Private Function InsertOrUpdate(id As Integer, insertSql As String, updateSql As String, row As Object) As Integer
+        If id = 0 Then Return Insert(insertSql, row)
+        Execute(updateSql, row)
+        Return id
+    End Function
+
+    ''' <summary>Makes the row inactive while usedSql (given @rowId) counts any use, else deletes it.</summary>
+    Private Function DeleteOrMakeInactive(table As String, idColumn As String, rowId As Integer, usedSql As String) As DeleteModelThatCanBeMadeInactiveResult
+        Dim result As New DeleteModelThatCanBeMadeInactiveResult With {.WasMadeInactive = QueryFirst(Of Integer)(usedSql, New With {rowId}) > 0}
+        result.WasDeleted = Not result.WasMadeInactive
+        Execute(If(result.WasDeleted, $"DELETE FROM {table} WHERE {idColumn} = @rowId", $"UPDATE {table} SET IsActive = 0 WHERE {idColumn} = @rowId"), New With {rowId})
+        Return result
     End Function
 
     Public Function GetReceiptById(receiptId As Integer) As ReceiptEntity
