@@ -78,7 +78,7 @@ Public Class ReceiptServiceReceiptsTests
         Assert.Equal("6", _db.Scalar(Of String)("SELECT group_concat(PoaId) FROM Transactions"))
     End Sub
 
-    <Fact(Skip:="Until the fee-setup area's ...ForSelection members of ReceiptProcessor are merged")>
+    <Fact>
     Public Sub AdjustmentForm_DateTimeFlags()
         Assert.True(_service.GetReceiptAdjustmentInitializationInfo(1).LeaveReceiptDateTimeBlank)
         _db.Run("INSERT INTO Options VALUES ('default_receipttime', NULL, 'Y')")
