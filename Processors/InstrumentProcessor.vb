@@ -81,6 +81,6 @@ Public Class InstrumentProcessor
     End Function
 
     Public Function DoesInstrumentUseAutoBook(instrumentId As Integer) As Boolean
-        Return QueryFirst(Of Boolean)("SELECT UsesAutoBook FROM Instruments WHERE InstrumentId = @instrumentId", New With {instrumentId})
+        Return QueryFirst(Of Boolean)("SELECT EXISTS(SELECT 1 FROM BookTypeInstruments bi JOIN BookTypes b ON b.BookTypeId = bi.BookTypeId WHERE bi.InstrumentId = @instrumentId AND b.IsAutoBook = 1)", New With {instrumentId})
     End Function
 End Class

@@ -24,7 +24,7 @@ Public Class MarriageLicenseProcessor
 
     ''' <summary>Found by id, or by abbreviation or name in any letter case; with both given, the row of that id comes first.</summary>
     Public Function GetMarriageStateEntity(criteria As StateCriteria) As MarriageStateEntity
-        Return QueryFirst(Of MarriageStateEntity)("SELECT * FROM MarriageStates WHERE StateId = @StateId OR Abbreviation = @StateAbbreviation COLLATE NOCASE OR Name = @StateAbbreviation COLLATE NOCASE ORDER BY StateId = @StateId DESC", criteria)
+        Return QueryFirst(Of MarriageStateEntity)("SELECT * FROM States WHERE StateId = @StateId OR Abbreviation = @StateAbbreviation COLLATE NOCASE OR Name = @StateAbbreviation COLLATE NOCASE ORDER BY StateId = @StateId DESC", criteria)
     End Function
 
     Public Function GetMarriageRaceEntity(criteria As MarriageRaceCriteria) As MarriageRaceEntity

@@ -4,7 +4,7 @@ Public Class InstrumentServiceTests
 
     <Fact>
     Public Sub InstrumentLookups()
-        _db.Run("INSERT INTO Instruments (InstrumentId, Name, IsActive, IsDocumentType, UsesAutoBook) VALUES (1, 'Lien', 1, 1, 1), (2, 'Copy', 1, 0, 0), (3, 'Old', 0, 1, 1); INSERT INTO DepartmentInstruments (DepartmentId, InstrumentId) VALUES (9, 2); INSERT INTO BookTypeInstruments VALUES (4, 1), (4, 2)")
+        _db.Run("INSERT INTO Instruments (InstrumentId, Name, IsActive, IsDocumentType) VALUES (1, 'Lien', 1, 1), (2, 'Copy', 1, 0), (3, 'Old', 0, 1); INSERT INTO BookTypes (BookTypeId, Name, IsAutoBook) VALUES (4, 'Plats', 0), (5, 'Auto', 1); INSERT INTO DepartmentInstruments (DepartmentId, InstrumentId) VALUES (9, 2); INSERT INTO BookTypeInstruments VALUES (4, 1), (4, 2), (5, 1)")
         Assert.Equal({0, 2, 1}, _service.GetInstrumentsForSelection(New InstrumentCriteria With {.IncludeInitialEntry = True}).Select(Function(i) i.Value))
         Assert.Equal(2, _service.GetInstrumentsForSelection(New InstrumentCriteria With {.DepartmentId = 9}).Single().Value)
         Assert.True(_service.IsInstrumentDocumentType(1) AndAlso _service.DoesInstrumentUseAutoBook(1))

@@ -3,7 +3,7 @@ Public Class MarriageLicenseServiceTests
     Private ReadOnly _service As New Services.MarriageLicenseService(_db.ConnectionString)
 
     Public Sub New()
-        _db.Run("INSERT INTO MarriageStates VALUES (1, 'Colorado', 'CO'), (2, 'Wyoming', 'WY'); INSERT INTO MarriageStateFields VALUES (1, 1, 0, 'Groom', 1, 1), (2, 1, 1, 'Groom', 1, 0); INSERT INTO MarriageEndReasons VALUES (1, 'Divorce'), (2, 'Death'); INSERT INTO MarriageLicenses (MasterControlNumber) VALUES ('MC-1')")
+        _db.Run("INSERT INTO States VALUES (1, 'CO', 'Colorado'), (2, 'WY', 'Wyoming'); INSERT INTO MarriageStateFields VALUES (1, 1, 0, 'Groom', 1, 1), (2, 1, 1, 'Groom', 1, 0); INSERT INTO MarriageEndReasons VALUES (1, 'Divorce'), (2, 'Death'); INSERT INTO MarriageLicenses (MasterControlNumber) VALUES ('MC-1')")
     End Sub
 
     <Fact>
