@@ -80,4 +80,14 @@ Public Class DocumentServiceTests
         _service.ClearReleasedByOnDocuments({"9"}.ToList())
         Assert.Equal(1, _db.Scalar(Of Integer)("SELECT COUNT(*) FROM Documents WHERE ReleasedBy IS NOT NULL"))
     End Sub
+
+    <Fact>
+    Public Sub ReturnDocumentsForm_ClearsASavedDepartmentTheUserCanNoLongerChoose()
+        _db.Run("INSERT INTO UserDepartments VALUES (7, 1); INSERT INTO Options VALUES ('rtn_doc_state', 7, 'x=1|cboDepartments=Vitals'), ('ea_service_type', NULL, 'eagle'), ('ea_service_url', NULL, 'http://localhost/ea'), ('ea_service_username', NULL, 'svc')")
+        Dim info = _service.GetReturnDocumentFormInitializationInfo(7)
+        Assert.Equal("x=1|cboDepartments=", info.ControlState)
+        Assert.Equal({"", "Recorder"}, info.Departments.Select(Function(d) d.DisplayText))
+        Assert.Equal((AssessorServiceTypes.Eagle, "svc", 0), (info.AssessorServiceType, info.AssessorServiceUsername, info.OverrideDaysRemaining))
+        Assert.True(info.IsAssesorServiceDefined AndAlso info.SendImagesToAssessor)
+    End Sub
 End Class
