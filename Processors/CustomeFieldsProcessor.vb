@@ -43,19 +43,11 @@ Public Class CustomeFieldsProcessor
             Next
             If items.Any() Then Return items
         End If
-        If fieldGroup.CustomFieldGroupId = 0 Then
-            fieldGroup.CustomFieldGroupId = Insert("INSERT INTO CustomFieldGroups (Name) VALUES (@Name)", fieldGroup)
-        Else
-            Execute("UPDATE CustomFieldGroups SET Name = @Name WHERE CustomFieldGroupId = @CustomFieldGroupId", fieldGroup)
-        End If
+        fieldGroup.CustomFieldGroupId = InsertOrUpdate(fieldGroup.CustomFieldGroupId, "INSERT INTO CustomFieldGroups (Name) VALUES (@Name)", "UPDATE CustomFieldGroups SET Name = @Name WHERE CustomFieldGroupId = @CustomFieldGroupId", fieldGroup)
         Execute("DELETE FROM CustomFields WHERE CustomFieldGroupId = @CustomFieldGroupId AND CustomFieldId NOT IN @ids", New With {fieldGroup.CustomFieldGroupId, .ids = fields.Select(Function(f) f.CustomFieldId).ToList()})
         For Each field In fields
             field.CustomFieldGroupId = fieldGroup.CustomFieldGroupId
-            If field.CustomFieldId = 0 Then
-                field.CustomFieldId = Insert("INSERT INTO CustomFields (CustomFieldGroupId, Name, DataType, SortOrder) VALUES (@CustomFieldGroupId, @Name, @DataType, @SortOrder)", field)
-            Else
-                Execute("UPDATE CustomFields SET CustomFieldGroupId = @CustomFieldGroupId, Name = @Name, DataType = @DataType, SortOrder = @SortOrder WHERE CustomFieldId = @CustomFieldId", field)
-            End If
+            field.CustomFieldId = InsertOrUpdate(field.CustomFieldId, "INSERT INTO CustomFields (CustomFieldGroupId, Name, DataType, SortOrder) VALUES (@CustomFieldGroupId, @Name, @DataType, @SortOrder)", "UPDATE CustomFields SET CustomFieldGroupId = @CustomFieldGroupId, Name = @Name, DataType = @DataType, SortOrder = @SortOrder WHERE CustomFieldId = @CustomFieldId", field)
         Next
         Return items
     End Function

@@ -49,20 +49,8 @@ Public Class CustomerProcessor
     End Function
 
     Public Function SaveCustomer(customer As Customer, ignoreValidation As Boolean) As List(Of ValidationItem)
-        Dim result As New List(Of ValidationItem)
-        If Not ignoreValidation Then
-            If String.IsNullOrWhiteSpace(customer.Name) Then
-                result.Add(New ValidationItem("Name", "A customer needs a name."))
-            ElseIf QueryFirst(Of Integer)("SELECT COUNT(*) FROM Customers WHERE Name = @Name COLLATE NOCASE AND CustomerId <> @CustomerId", customer) > 0 Then
-                result.Add(New ValidationItem("Name", "Another customer already has this name."))
-            End If
-            If result.Count > 0 Then Return result
-        End If
-        If customer.CustomerId = 0 Then
-            customer.CustomerId = Insert("INSERT INTO Customers (Name, IsActive) VALUES (@Name, @IsActive)", customer)
-        Else
-            Execute("UPDATE Customers SET Name = @Name, IsActive = @IsActive WHERE CustomerId = @CustomerId", customer)
-        End If
+        Dim result = If(ignoreValidation, New List(Of ValidationItem), ValidateRequiredAndUnique("Customers", "CustomerId", customer.CustomerId, "Name", customer.Name))
+        If result.Count = 0 Then customer.CustomerId = InsertOrUpdate(customer.CustomerId, "INSERT INTO Customers (Name, IsActive) VALUES (@Name, @IsActive)", "UPDATE Customers SET Name = @Name, IsActive = @IsActive WHERE CustomerId = @CustomerId", customer)
         Return result
     End Function
 

@@ -35,11 +35,7 @@ Public Class DashboardProcessor
     Public Function SaveDashboard(ByRef currentDashboard As DashboardEntity) As List(Of ValidationItem)
         Dim items = ValidateDashboard(currentDashboard)
         If items.Any() Then Return items
-        If currentDashboard.DashboardId = 0 Then
-            currentDashboard.DashboardId = Insert("INSERT INTO Dashboards (Name, IsPublic, UserId) VALUES (@Name, @IsPublic, @UserId)", currentDashboard)
-        Else
-            Execute("UPDATE Dashboards SET Name = @Name, IsPublic = @IsPublic, UserId = @UserId WHERE DashboardId = @DashboardId", currentDashboard)
-        End If
+        currentDashboard.DashboardId = InsertOrUpdate(currentDashboard.DashboardId, "INSERT INTO Dashboards (Name, IsPublic, UserId) VALUES (@Name, @IsPublic, @UserId)", "UPDATE Dashboards SET Name = @Name, IsPublic = @IsPublic, UserId = @UserId WHERE DashboardId = @DashboardId", currentDashboard)
         Return items
     End Function
 

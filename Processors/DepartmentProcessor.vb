@@ -50,20 +50,8 @@ Public Class DepartmentProcessor
     End Function
 
     Public Function SaveDepartment(department As Department, doValidation As Boolean) As List(Of ValidationItem)
-        Dim problems As New List(Of ValidationItem)
-        If doValidation Then
-            If String.IsNullOrWhiteSpace(department.Name) Then
-                problems.Add(New ValidationItem("Name", "A name is required."))
-            ElseIf QueryFirst(Of Integer)("SELECT COUNT(*) FROM Departments WHERE Name = @Name COLLATE NOCASE AND DepartmentId <> @DepartmentId", department) > 0 Then
-                problems.Add(New ValidationItem("Name", "Another department already has this name."))
-            End If
-            If problems.Count > 0 Then Return problems
-        End If
-        If department.DepartmentId = 0 Then
-            department.DepartmentId = Insert("INSERT INTO Departments (Name, IsActive, ResetIncrementalAnnually, IncrementalStartNumber, NextAvailableDocumentNumber) VALUES (@Name, @IsActive, @ResetIncrementalAnnually, @IncrementalStartNumber, @NextAvailableDocumentNumber)", department)
-        Else
-            Execute("UPDATE Departments SET Name = @Name, IsActive = @IsActive, ResetIncrementalAnnually = @ResetIncrementalAnnually, IncrementalStartNumber = @IncrementalStartNumber, NextAvailableDocumentNumber = @NextAvailableDocumentNumber WHERE DepartmentId = @DepartmentId", department)
-        End If
+        Dim problems = If(doValidation, ValidateRequiredAndUnique("Departments", "DepartmentId", department.DepartmentId, "Name", department.Name), New List(Of ValidationItem))
+        If problems.Count = 0 Then department.DepartmentId = InsertOrUpdate(department.DepartmentId, "INSERT INTO Departments (Name, IsActive, ResetIncrementalAnnually, IncrementalStartNumber, NextAvailableDocumentNumber) VALUES (@Name, @IsActive, @ResetIncrementalAnnually, @IncrementalStartNumber, @NextAvailableDocumentNumber)", "UPDATE Departments SET Name = @Name, IsActive = @IsActive, ResetIncrementalAnnually = @ResetIncrementalAnnually, IncrementalStartNumber = @IncrementalStartNumber, NextAvailableDocumentNumber = @NextAvailableDocumentNumber WHERE DepartmentId = @DepartmentId", department)
         Return problems
     End Function
 End Class

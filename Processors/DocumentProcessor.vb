@@ -158,19 +158,11 @@ Public Class DocumentProcessor
     Public Function SaveBookType(bookType As BookType, doValidation As Boolean, bookLabel As String) As List(Of ValidationItem)
         Dim items As New List(Of ValidationItem)
         If doValidation Then
-            If String.IsNullOrWhiteSpace(bookType.Name) Then
-                items.Add(New ValidationItem("Name", "Name is required"))
-            ElseIf QueryFirst(Of Boolean)("SELECT EXISTS(SELECT 1 FROM BookTypes WHERE Name = @Name COLLATE NOCASE AND BookTypeId <> @BookTypeId)", bookType) Then
-                items.Add(New ValidationItem("Name", "Name is already used by another book type"))
-            End If
+            items.AddRange(ValidateRequiredAndUnique("BookTypes", "BookTypeId", bookType.BookTypeId, "Name", bookType.Name))
             If bookType.IsAutoBook AndAlso String.IsNullOrWhiteSpace(bookType.CurrentBook) Then items.Add(New ValidationItem("CurrentBook", bookLabel & " is required"))
             If items.Count > 0 Then Return items
         End If
-        If bookType.BookTypeId = 0 Then
-            bookType.BookTypeId = Insert("INSERT INTO BookTypes (Name, IsAutoBook, CurrentBook, NextAvailablePage, AutoRoll, AllowOverage, MaxPages, IncrementType) VALUES (@Name, @IsAutoBook, @CurrentBook, @NextAvailablePage, @AutoRoll, @AllowOverage, @MaxPages, @IncrementType)", bookType)
-        Else
-            Execute("UPDATE BookTypes SET Name = @Name, IsAutoBook = @IsAutoBook, CurrentBook = @CurrentBook, NextAvailablePage = @NextAvailablePage, AutoRoll = @AutoRoll, AllowOverage = @AllowOverage, MaxPages = @MaxPages, IncrementType = @IncrementType WHERE BookTypeId = @BookTypeId", bookType)
-        End If
+        bookType.BookTypeId = InsertOrUpdate(bookType.BookTypeId, "INSERT INTO BookTypes (Name, IsAutoBook, CurrentBook, NextAvailablePage, AutoRoll, AllowOverage, MaxPages, IncrementType) VALUES (@Name, @IsAutoBook, @CurrentBook, @NextAvailablePage, @AutoRoll, @AllowOverage, @MaxPages, @IncrementType)", "UPDATE BookTypes SET Name = @Name, IsAutoBook = @IsAutoBook, CurrentBook = @CurrentBook, NextAvailablePage = @NextAvailablePage, AutoRoll = @AutoRoll, AllowOverage = @AllowOverage, MaxPages = @MaxPages, IncrementType = @IncrementType WHERE BookTypeId = @BookTypeId", bookType)
         Return items
     End Function
 

@@ -14,11 +14,7 @@ Public Class FieldOptionProcessor
 
     Public Sub SaveFieldOptions(options As List(Of FieldOption))
         For Each fieldOption In options
-            If fieldOption.FieldOptionId = 0 Then
-                fieldOption.FieldOptionId = Insert("INSERT INTO FieldOptions (FormId, FieldName, IsVisible, IsRequired, DefaultValue) VALUES (@FormId, @FieldName, @IsVisible, @IsRequired, @DefaultValue)", fieldOption)
-            Else
-                Execute("UPDATE FieldOptions SET FormId = @FormId, FieldName = @FieldName, IsVisible = @IsVisible, IsRequired = @IsRequired, DefaultValue = @DefaultValue WHERE FieldOptionId = @FieldOptionId", fieldOption)
-            End If
+            fieldOption.FieldOptionId = InsertOrUpdate(fieldOption.FieldOptionId, "INSERT INTO FieldOptions (FormId, FieldName, IsVisible, IsRequired, DefaultValue) VALUES (@FormId, @FieldName, @IsVisible, @IsRequired, @DefaultValue)", "UPDATE FieldOptions SET FormId = @FormId, FieldName = @FieldName, IsVisible = @IsVisible, IsRequired = @IsRequired, DefaultValue = @DefaultValue WHERE FieldOptionId = @FieldOptionId", fieldOption)
         Next
     End Sub
 End Class

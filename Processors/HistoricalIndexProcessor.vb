@@ -9,18 +9,10 @@ Public Class HistoricalIndexProcessor
     End Sub
 
     Public Sub SaveListing(ByRef listingEntity As HistoricalIndexListingEntity)
-        If listingEntity.HistoricalIndexListingId = 0 Then
-            listingEntity.HistoricalIndexListingId = Insert("INSERT INTO HistoricalIndexListings (Book, Page, Grantor, Grantee, RecordedDate) VALUES (@Book, @Page, @Grantor, @Grantee, @RecordedDate)", listingEntity)
-        Else
-            Execute("UPDATE HistoricalIndexListings SET Book = @Book, Page = @Page, Grantor = @Grantor, Grantee = @Grantee, RecordedDate = @RecordedDate WHERE HistoricalIndexListingId = @HistoricalIndexListingId", listingEntity)
-        End If
+        listingEntity.HistoricalIndexListingId = InsertOrUpdate(listingEntity.HistoricalIndexListingId, "INSERT INTO HistoricalIndexListings (Book, Page, Grantor, Grantee, RecordedDate) VALUES (@Book, @Page, @Grantor, @Grantee, @RecordedDate)", "UPDATE HistoricalIndexListings SET Book = @Book, Page = @Page, Grantor = @Grantor, Grantee = @Grantee, RecordedDate = @RecordedDate WHERE HistoricalIndexListingId = @HistoricalIndexListingId", listingEntity)
     End Sub
 
     Public Sub SaveImage(ByRef imageEntity As HistoricalIndexImageEntity)
-        If imageEntity.HistoricalIndexImageId = 0 Then
-            imageEntity.HistoricalIndexImageId = Insert("INSERT INTO HistoricalIndexImages (HistoricalIndexListingId, PageNumber, RelativePath, FileName) VALUES (@HistoricalIndexListingId, @PageNumber, @RelativePath, @FileName)", imageEntity)
-        Else
-            Execute("UPDATE HistoricalIndexImages SET HistoricalIndexListingId = @HistoricalIndexListingId, PageNumber = @PageNumber, RelativePath = @RelativePath, FileName = @FileName WHERE HistoricalIndexImageId = @HistoricalIndexImageId", imageEntity)
-        End If
+        imageEntity.HistoricalIndexImageId = InsertOrUpdate(imageEntity.HistoricalIndexImageId, "INSERT INTO HistoricalIndexImages (HistoricalIndexListingId, PageNumber, RelativePath, FileName) VALUES (@HistoricalIndexListingId, @PageNumber, @RelativePath, @FileName)", "UPDATE HistoricalIndexImages SET HistoricalIndexListingId = @HistoricalIndexListingId, PageNumber = @PageNumber, RelativePath = @RelativePath, FileName = @FileName WHERE HistoricalIndexImageId = @HistoricalIndexImageId", imageEntity)
     End Sub
 End Class

@@ -39,11 +39,7 @@ Public Class PrintQueueProcessor
     ''' <summary>Inserts (setting the new ids back) or updates the queue and each of its items.</summary>
     Public Sub SavePrintQueueEntity(printQueueEntity As PrintQueueEntity)
         If printQueueEntity.CreatedDate = Nothing Then printQueueEntity.CreatedDate = Date.Now
-        If printQueueEntity.PrintQueueId = 0 Then
-            printQueueEntity.PrintQueueId = Insert("INSERT INTO PrintQueues (UserId, Workstation, CreatedDate, IsOpen) VALUES (@UserId, @Workstation, @CreatedDate, @IsOpen)", printQueueEntity)
-        Else
-            Execute(UpdateQueueSql, printQueueEntity)
-        End If
+        printQueueEntity.PrintQueueId = InsertOrUpdate(printQueueEntity.PrintQueueId, "INSERT INTO PrintQueues (UserId, Workstation, CreatedDate, IsOpen) VALUES (@UserId, @Workstation, @CreatedDate, @IsOpen)", UpdateQueueSql, printQueueEntity)
         For Each item In printQueueEntity.Items
             item.PrintQueueId = printQueueEntity.PrintQueueId
             If item.PrintQueueItemId = 0 Then

@@ -38,6 +38,24 @@ Public MustInherit Class ProcessorBase
         End Using
     End Function
 
+    ''' <summary>Inserts the row when id is 0, else updates it; gives the row's id.</summary>
+    Protected Function InsertOrUpdate(id As Integer, insertSql As String, updateSql As String, row As Object) As Integer
+        If id = 0 Then Return Insert(insertSql, row)
+        Execute(updateSql, row)
+        Return id
+    End Function
+
+    ''' <summary>A ValidationItem when value is blank or another row of the table already has it (any letter case).</summary>
+    Protected Function ValidateRequiredAndUnique(table As String, idColumn As String, id As Integer, column As String, value As String) As List(Of ValidationItem)
+        Dim items As New List(Of ValidationItem)
+        If String.IsNullOrWhiteSpace(value) Then
+            items.Add(New ValidationItem(column, $"{column} is required."))
+        ElseIf QueryFirst(Of Integer)($"SELECT COUNT(*) FROM {table} WHERE {column} = @value COLLATE NOCASE AND {idColumn} <> @rowId", New With {value, .rowId = id}) > 0 Then
+            items.Add(New ValidationItem(column, $"{column} '{value}' is already used."))
+        End If
+        Return items
+    End Function
+
     ''' <summary>
     ''' VB merges anonymous types whose member names differ only in case, so a member can reach Dapper
     ''' spelled otherwise than the SQL spells it, and SQLite matches parameter names exactly. The

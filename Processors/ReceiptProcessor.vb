@@ -194,24 +194,6 @@ Public Class ReceiptProcessor
         Return items
     End Function
 
-    ''' <summary>A ValidationItem when the value is blank or another row of the table already has it.</summary>
-    Private Function ValidateRequiredAndUnique(table As String, idColumn As String, id As Integer, column As String, value As String) As List(Of ValidationItem)
-        Dim items As New List(Of ValidationItem)
-        If String.IsNullOrWhiteSpace(value) Then
-            items.Add(New ValidationItem(column, $"{column} is required."))
-        ElseIf QueryFirst(Of Integer)($"SELECT COUNT(*) FROM {table} WHERE {column} = @value AND {idColumn} <> @rowId", New With {value, .rowId = id}) > 0 Then
-            items.Add(New ValidationItem(column, $"{column} '{value}' is already used."))
-        End If
-        Return items
-    End Function
-
-    ''' <summary>Inserts the row when id is 0, else updates it; gives the row's id.</summary>
-    Private Function InsertOrUpdate(id As Integer, insertSql As String, updateSql As String, row As Object) As Integer
-        If id = 0 Then Return Insert(insertSql, row)
-        Execute(updateSql, row)
-        Return id
-    End Function
-
     ''' <summary>Makes the row inactive while usedSql (given @rowId) counts any use, else deletes it.</summary>
     Private Function DeleteOrMakeInactive(table As String, idColumn As String, rowId As Integer, usedSql As String) As DeleteModelThatCanBeMadeInactiveResult
         Dim result As New DeleteModelThatCanBeMadeInactiveResult With {.WasMadeInactive = QueryFirst(Of Integer)(usedSql, New With {rowId}) > 0}
