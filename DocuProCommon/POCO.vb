@@ -225,23 +225,11 @@ Namespace POCO
     End Class
 
     Public Class DocumentImage
-        Public Property ImageId As Integer
-        Public Property DocumentId As Integer
-        Public Property PageNumber As Integer
-        Public Property IsPrivate As Boolean
-        Public Property RelativePath As String
-        Public Property FileName As String
+        Inherits ImageEntity
     End Class
 
     Public Class DocumentsGridDocument
-        Public Property DocumentId As Integer
-        Public Property DocumentNumber As String
-        Public Property Book As String
-        Public Property Page As String
-        Public Property VolCert As String
-        Public Property DepartmentName As String
-        Public Property InstrumentName As String
-        Public Property RecordedDate As Date?
+        Inherits DocumentsGridDocumentQueryableItem
         Public Property RecordedTime As String
     End Class
 

@@ -94,8 +94,9 @@ Public Class DocumentProcessor
     ''' <summary>The matching documents, their recorded time written with seconds when UseLongTimeFormat is set.</summary>
     Public Function GetDocumentsForDocumentGrids(criteria As DocumentSearchCriteria(Of DocumentsGridDocumentQueryableItem)) As List(Of DocumentsGridDocument)
         Dim timeFormat = If(criteria.UseLongTimeFormat, "h:mm:ss tt", "h:mm tt")
-        Return FindDocuments(criteria).Select(Function(d) New DocumentsGridDocument With {.DocumentId = d.DocumentId, .DocumentNumber = d.DocumentNumber, .Book = d.Book, .Page = d.Page, .VolCert = d.VolCert, .DepartmentName = d.DepartmentName, .InstrumentName = d.InstrumentName, .RecordedDate = d.RecordedDate,
-            .RecordedTime = d.RecordedDate?.ToString(timeFormat, Globalization.CultureInfo.InvariantCulture)}).ToList()
+        Dim documents = FindDocuments(Of DocumentsGridDocument)(criteria.DocumentIds, criteria.DepartmentIds, criteria.RecordedDateStart, criteria.RecordedDateEnd)
+        documents.ForEach(Sub(d) d.RecordedTime = d.RecordedDate?.ToString(timeFormat, Globalization.CultureInfo.InvariantCulture))
+        Return documents
     End Function
 
     Public Function GetDocumentsRecordedCount(criteria As DocumentsRecordedCriteria) As Integer
