@@ -48,7 +48,7 @@ Public Class DashboardProcessor
     End Sub
 
     Public Function GetDashboardWidgets(dashboardId As Long) As List(Of UserDashboardLoader)
-        Return GetWidgetsOf(dashboardId, Nothing)
+        Return _GetWidgetsOf(dashboardId, Nothing)
     End Function
 
     ''' <summary>The public dashboards and the user's own.</summary>
@@ -58,8 +58,8 @@ Public Class DashboardProcessor
 
     ''' <summary>The user's own widgets on the dashboard, else the dashboard's.</summary>
     Public Function GetUserDashboardWidgets(userId As Integer, dashboardId As Integer) As List(Of UserDashboardLoader)
-        Dim widgets = GetWidgetsOf(dashboardId, userId)
-        Return If(widgets.Any(), widgets, GetWidgetsOf(dashboardId, Nothing))
+        Dim widgets = _GetWidgetsOf(dashboardId, userId)
+        Return If(widgets.Any(), widgets, _GetWidgetsOf(dashboardId, Nothing))
     End Function
 
     Public Function GetDashboardById(dashboardId As Long) As DashboardEntity
@@ -76,7 +76,7 @@ Public Class DashboardProcessor
         Return items
     End Function
 
-    Private Function GetWidgetsOf(dashboardId As Long, userId As Integer?) As List(Of UserDashboardLoader)
+    Private Function _GetWidgetsOf(dashboardId As Long, userId As Integer?) As List(Of UserDashboardLoader)
         Return Query(Of UserDashboardLoader)("SELECT w.WidgetId, w.Name, d.SortOrder FROM UserDashboardWidgets d JOIN Widgets w ON w.WidgetId = d.WidgetId WHERE d.DashboardId = @dashboardId AND d.UserId IS @userId ORDER BY d.SortOrder", New With {dashboardId, userId})
     End Function
 End Class

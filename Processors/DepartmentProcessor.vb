@@ -1,4 +1,4 @@
-' A department's own option rows are the Options rows whose key begins with "department_{id}_".
+''' <summary>A department's own option rows are the Options rows whose key begins with "department_{id}_".</summary>
 Public Class DepartmentProcessor
     Inherits ProcessorBase
 

@@ -39,7 +39,7 @@ Public Class DocumentProcessor
     End Function
 
     Public Function GetBookLabel() As String
-        Return GetLabel("book_label", "Book")
+        Return _GetLabel("book_label", "Book")
     End Function
 
     Public Function GetBookType(bookTypeID As Integer) As BookType
@@ -55,7 +55,7 @@ Public Class DocumentProcessor
         Dim info As New AutoRollInfo With {.Book = currentBookNumber, .Page = nextAvailablePage, .NextBook = currentBookNumber, .NextAvailablePage = nextAvailablePage + pages}
         If Not autoRoll OrElse nextAvailablePage + pages - 1 <= maxPages Then Return info
         info.DidRoll = True
-        info.NextBook = IncrementBook(currentBookNumber, incrementType)
+        info.NextBook = _IncrementBook(currentBookNumber, incrementType)
         If allowOverage Then
             info.NextAvailablePage = 1
         Else
@@ -94,17 +94,17 @@ Public Class DocumentProcessor
     ''' <summary>The matching documents, their recorded time written with seconds when UseLongTimeFormat is set.</summary>
     Public Function GetDocumentsForDocumentGrids(criteria As DocumentSearchCriteria(Of DocumentsGridDocumentQueryableItem)) As List(Of DocumentsGridDocument)
         Dim timeFormat = If(criteria.UseLongTimeFormat, "h:mm:ss tt", "h:mm tt")
-        Dim documents = FindDocuments(Of DocumentsGridDocument)(criteria.DocumentIds, criteria.DepartmentIds, criteria.RecordedDateStart, criteria.RecordedDateEnd)
+        Dim documents = _FindDocuments(Of DocumentsGridDocument)(criteria.DocumentIds, criteria.DepartmentIds, criteria.RecordedDateStart, criteria.RecordedDateEnd)
         documents.ForEach(Sub(d) d.RecordedTime = d.RecordedDate?.ToString(timeFormat, Globalization.CultureInfo.InvariantCulture))
         Return documents
     End Function
 
     Public Function GetDocumentsRecordedCount(criteria As DocumentsRecordedCriteria) As Integer
-        Return FindDocuments(Of Integer)(Nothing, criteria.DepartmentIds, criteria.RecordedDateStart, criteria.RecordedDateEnd, "COUNT(*)")(0)
+        Return _FindDocuments(Of Integer)(Nothing, criteria.DepartmentIds, criteria.RecordedDateStart, criteria.RecordedDateEnd, "COUNT(*)")(0)
     End Function
 
     Public Function GetDocumentIdsWithNumbers(criteria As DocumentSearchCriteria(Of MinimalDocumentSearchResult)) As List(Of DocumentIDWithNumber)
-        Return FindDocuments(criteria).Select(Function(d) New DocumentIDWithNumber With {.DocumentId = d.DocumentId, .DocumentNumber = d.DocumentNumber}).ToList()
+        Return _FindDocuments(criteria).Select(Function(d) New DocumentIDWithNumber With {.DocumentId = d.DocumentId, .DocumentNumber = d.DocumentNumber}).ToList()
     End Function
 
     Public Function GetDocumentImagesForDocuments(criteria As GetDocumentImagesCriteria) As List(Of DocumentImage)
@@ -116,7 +116,7 @@ Public Class DocumentProcessor
     End Function
 
     Public Function GetPageLabel() As String
-        Return GetLabel("page_label", "Page")
+        Return _GetLabel("page_label", "Page")
     End Function
 
     ''' <summary>
@@ -132,11 +132,11 @@ Public Class DocumentProcessor
     End Function
 
     Public Function GetDocumentsByDateDepartment(recordDateStart As Date?, recordDateEnd As Date?, departments As List(Of Integer)) As List(Of DocumentDatesAndDepartmentEntity)
-        Return FindDocuments(Of DocumentDatesAndDepartmentEntity)(Nothing, departments, recordDateStart, recordDateEnd)
+        Return _FindDocuments(Of DocumentDatesAndDepartmentEntity)(Nothing, departments, recordDateStart, recordDateEnd)
     End Function
 
     Public Function GetDocumentIdNumberRecordDateForDepartment(departmentId As Integer) As List(Of DocumentIdNumberRecordDate)
-        Return FindDocuments(Of DocumentIdNumberRecordDate)(Nothing, New List(Of Integer) From {departmentId}, Nothing, Nothing)
+        Return _FindDocuments(Of DocumentIdNumberRecordDate)(Nothing, New List(Of Integer) From {departmentId}, Nothing, Nothing)
     End Function
 
     Public Function GetDocumentNotes(documentID As Integer) As String
@@ -148,7 +148,7 @@ Public Class DocumentProcessor
     End Function
 
     Public Function GetVolCertLabel() As String
-        Return GetLabel("volcert_label", "Vol/Cert")
+        Return _GetLabel("volcert_label", "Vol/Cert")
     End Function
 
     Public Function IsDocumentNumberInUseForDepartment(documentNumberToCheck As String, departmentId As Integer) As Boolean
@@ -171,17 +171,17 @@ Public Class DocumentProcessor
         Return QueryFirst(Of Boolean)("SELECT EXISTS(SELECT 1 FROM BookTypes WHERE IsAutoBook = 1)")
     End Function
 
-    Private Function GetLabel(optionKey As String, defaultLabel As String) As String
+    Private Function _GetLabel(optionKey As String, defaultLabel As String) As String
         Dim label = New UtilitiesProcesor(ConnectionString).GetOption(New OptionCriteria With {.OptionKey = optionKey})
         Return If(String.IsNullOrWhiteSpace(label), defaultLabel, label)
     End Function
 
-    Private Function FindDocuments(Of T)(criteria As DocumentSearchCriteria(Of T)) As List(Of T)
-        Return FindDocuments(Of T)(criteria.DocumentIds, criteria.DepartmentIds, criteria.RecordedDateStart, criteria.RecordedDateEnd)
+    Private Function _FindDocuments(Of T)(criteria As DocumentSearchCriteria(Of T)) As List(Of T)
+        Return _FindDocuments(Of T)(criteria.DocumentIds, criteria.DepartmentIds, criteria.RecordedDateStart, criteria.RecordedDateEnd)
     End Function
 
     ''' <summary>Documents with their department and instrument names; a filter given as Nothing is left out, the end date counts whole.</summary>
-    Private Function FindDocuments(Of T)(documentIds As List(Of Integer), departmentIds As List(Of Integer), startDate As Date?, endDate As Date?, Optional columns As String = "d.*, dp.Name AS DepartmentName, i.Name AS InstrumentName") As List(Of T)
+    Private Function _FindDocuments(Of T)(documentIds As List(Of Integer), departmentIds As List(Of Integer), startDate As Date?, endDate As Date?, Optional columns As String = "d.*, dp.Name AS DepartmentName, i.Name AS InstrumentName") As List(Of T)
         Dim where = "1 = 1"
         If documentIds IsNot Nothing Then where &= " AND d.DocumentId IN @documentIds"
         If departmentIds IsNot Nothing Then where &= " AND d.DepartmentId IN @departmentIds"
@@ -191,7 +191,7 @@ Public Class DocumentProcessor
     End Function
 
     ''' <summary>The next book number: the trailing digits (Numeric) or capital letters (Alphabetic) counted up, "99" to "100", "Z" to "AA".</summary>
-    Private Shared Function IncrementBook(book As String, incrementType As IncrementTypes) As String
+    Private Shared Function _IncrementBook(book As String, incrementType As IncrementTypes) As String
         Dim first = If(incrementType = IncrementTypes.Alphabetic, "A"c, "0"c)
         Dim last = If(incrementType = IncrementTypes.Alphabetic, "Z"c, "9"c)
         Dim chars = If(book, "").ToCharArray()

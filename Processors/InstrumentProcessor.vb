@@ -46,14 +46,14 @@ Public Class InstrumentProcessor
     End Function
 
     Public Function GetInstrumentFormsForInstrumentType(instrumentTypeId As Integer) As List(Of InstrumentForm)
-        Return InstrumentForms("f.InstrumentId = @instrumentTypeId", New With {instrumentTypeId})
+        Return _InstrumentForms("f.InstrumentId = @instrumentTypeId", New With {instrumentTypeId})
     End Function
 
     Public Function GetInstrumentFormsForInstrumentAndReportType(instrumentTypes As List(Of Integer), reportType As ReportTypes) As List(Of InstrumentForm)
-        Return InstrumentForms("f.InstrumentId IN @instrumentTypes AND f.ReportType = @reportType", New With {instrumentTypes, reportType})
+        Return _InstrumentForms("f.InstrumentId IN @instrumentTypes AND f.ReportType = @reportType", New With {instrumentTypes, reportType})
     End Function
 
-    Private Function InstrumentForms(filter As String, param As Object) As List(Of InstrumentForm)
+    Private Function _InstrumentForms(filter As String, param As Object) As List(Of InstrumentForm)
         Return Query(Of InstrumentForm)("SELECT f.*, r.Name AS ReportName FROM InstrumentForms f JOIN ReportDefinitions r ON r.ReportDefinitionId = f.ReportDefinitionId WHERE " & filter & " ORDER BY f.InstrumentId, f.ReportType", param)
     End Function
 

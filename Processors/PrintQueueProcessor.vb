@@ -28,7 +28,7 @@ Public Class PrintQueueProcessor
     End Function
 
     Public Function GetOpenPrintQueueEntity(userId As Integer, workstation As String) As PrintQueueEntity
-        Return WithItems(QueryFirst(Of PrintQueueEntity)("SELECT * FROM PrintQueues WHERE UserId = @userId AND Workstation = @workstation AND IsOpen = 1 ORDER BY PrintQueueId DESC", New With {userId, workstation}))
+        Return _WithItems(QueryFirst(Of PrintQueueEntity)("SELECT * FROM PrintQueues WHERE UserId = @userId AND Workstation = @workstation AND IsOpen = 1 ORDER BY PrintQueueId DESC", New With {userId, workstation}))
     End Function
 
     ''' <summary>The queues of the criteria's user, workstation and open state (each when given), newest first, with their totals.</summary>
@@ -75,10 +75,10 @@ Public Class PrintQueueProcessor
     End Sub
 
     Public Function GetPrintQueue(printQueueId As Long) As PrintQueueEntity
-        Return WithItems(QueryFirst(Of PrintQueueEntity)("SELECT * FROM PrintQueues WHERE PrintQueueId = @printQueueId", New With {printQueueId}))
+        Return _WithItems(QueryFirst(Of PrintQueueEntity)("SELECT * FROM PrintQueues WHERE PrintQueueId = @printQueueId", New With {printQueueId}))
     End Function
 
-    Private Function WithItems(queue As PrintQueueEntity) As PrintQueueEntity
+    Private Function _WithItems(queue As PrintQueueEntity) As PrintQueueEntity
         If queue IsNot Nothing Then queue.Items = GetPrintQueueItems(queue.PrintQueueId)
         Return queue
     End Function

@@ -31,7 +31,7 @@ Public Class ReceiptProcessor
     End Function
 
     Public Function DeleteCashDrawer(cashDrawerId As Integer) As DeleteModelThatCanBeMadeInactiveResult
-        Return DeleteOrMakeInactive("CashDrawers", "CashDrawerId", cashDrawerId, "SELECT COUNT(*) FROM Transactions WHERE CashDrawerId = @rowId")
+        Return _DeleteOrMakeInactive("CashDrawers", "CashDrawerId", cashDrawerId, "SELECT COUNT(*) FROM Transactions WHERE CashDrawerId = @rowId")
     End Function
 
     Public Function DeleteFeeInput(feeInputId As Integer, feeInputCode As String) As List(Of ValidationItem)
@@ -43,7 +43,7 @@ Public Class ReceiptProcessor
     End Function
 
     Public Function DeleteFeeStructure(feeStructureId As Integer) As DeleteModelThatCanBeMadeInactiveResult
-        Dim result = DeleteOrMakeInactive("FeeStructures", "FeeStructureId", feeStructureId, "SELECT (SELECT COUNT(*) FROM DepartmentInstruments WHERE FeeStructureId = @rowId) + (SELECT COUNT(*) FROM ReceiptItems WHERE FeeStructureId = @rowId)")
+        Dim result = _DeleteOrMakeInactive("FeeStructures", "FeeStructureId", feeStructureId, "SELECT (SELECT COUNT(*) FROM DepartmentInstruments WHERE FeeStructureId = @rowId) + (SELECT COUNT(*) FROM ReceiptItems WHERE FeeStructureId = @rowId)")
         If result.WasDeleted Then Execute("DELETE FROM FeeItems WHERE FeeStructureId = @feeStructureId", New With {feeStructureId})
         Return result
     End Function
@@ -195,7 +195,7 @@ Public Class ReceiptProcessor
     End Function
 
     ''' <summary>Makes the row inactive while usedSql (given @rowId) counts any use, else deletes it.</summary>
-    Private Function DeleteOrMakeInactive(table As String, idColumn As String, rowId As Integer, usedSql As String) As DeleteModelThatCanBeMadeInactiveResult
+    Private Function _DeleteOrMakeInactive(table As String, idColumn As String, rowId As Integer, usedSql As String) As DeleteModelThatCanBeMadeInactiveResult
         Dim result As New DeleteModelThatCanBeMadeInactiveResult With {.WasMadeInactive = QueryFirst(Of Integer)(usedSql, New With {rowId}) > 0}
         result.WasDeleted = Not result.WasMadeInactive
         Execute(If(result.WasDeleted, $"DELETE FROM {table} WHERE {idColumn} = @rowId", $"UPDATE {table} SET IsActive = 0 WHERE {idColumn} = @rowId"), New With {rowId})
@@ -306,7 +306,7 @@ Public Class ReceiptProcessor
         If items.Count > 0 Then Return items
 
         adjustment.UserId = userId
-        adjustment.ReceiptNumber = NextReceiptNumber()
+        adjustment.ReceiptNumber = _NextReceiptNumber()
         adjustment.ReceiptId = Insert("INSERT INTO Receipts (ReceiptNumber, ReceiptType, CustomerId, UserId, Workstation, ReceiptDate) VALUES (@ReceiptNumber, @ReceiptType, @CustomerId, @userId, @workstation, COALESCE(@ReceiptDate, datetime('now', 'localtime')))",
                                       New With {adjustment.ReceiptNumber, .ReceiptType = ReceiptTypes.Adjustment, adjustment.CustomerId, userId, workstation, adjustment.ReceiptDate})
         Execute("INSERT INTO Transactions (ReceiptId, CustomerId, Amount, PaymentTypeId, CashDrawerId, AccountId, ReceiptAdjustmentTypeId, TransactionDate) SELECT ReceiptId, CustomerId, @Amount, @PaymentTypeId, @CashDrawerId, @AccountId, @ReceiptAdjustmentTypeId, ReceiptDate FROM Receipts WHERE ReceiptId = @ReceiptId",
@@ -321,7 +321,7 @@ Public Class ReceiptProcessor
     Private Const InPeriod As String = "t.IsVoid = 0 AND t.TransactionDate >= @StartDate AND t.TransactionDate < date(@EndDate, '+1 day')"
 
     ''' <summary>Issues the next receipt number; the counter starts from the highest number already on a receipt.</summary>
-    Private Function NextReceiptNumber() As Integer
+    Private Function _NextReceiptNumber() As Integer
         Return QueryFirst(Of Integer)("INSERT INTO ReceiptNumbers SELECT (SELECT COALESCE(MAX(ReceiptNumber), 0) FROM Receipts) WHERE NOT EXISTS (SELECT * FROM ReceiptNumbers); UPDATE ReceiptNumbers SET LastReceiptNumber = LastReceiptNumber + 1; SELECT LastReceiptNumber FROM ReceiptNumbers")
     End Function
 End Class

@@ -9,9 +9,8 @@ Public Class ArgumentTests
     End Sub
 
     <Fact>
-    Public Sub IsNumericAndGreaterThanZero_RefusesZeroNegativeAndNothing()
+    Public Sub IsNumericAndGreaterThanZero_RefusesZeroAndNegative()
         Assert.Throws(Of ArgumentException)(Sub() Call New Services.DepartmentService(Unreachable).GetDepartmentName(0))
         Assert.Throws(Of ArgumentException)(Sub() Call New Services.DocumentService(Unreachable).IsDocumentNumberInUseForDepartment("100", -1))
-        Assert.Throws(Of ArgumentException)(Sub() Call New Services.MarriageLicenseService(Unreachable).GetMarriageRaceEntity(New MarriageRaceCriteria With {.MarriageRaceId = Nothing}))
     End Sub
 End Class

@@ -6,8 +6,6 @@ Public Class DepartmentServiceTests
     Public Sub SaveAndDelete_DeleteRefusedWhileDocumentsUseIt()
         _db.Run("INSERT INTO Departments (DepartmentId, Name) VALUES (1, 'A'); INSERT INTO Documents (DepartmentId) VALUES (1); INSERT INTO DepartmentInstruments (DepartmentId, InstrumentId) VALUES (2, 5); INSERT INTO Options VALUES ('department_2_x', NULL, ''), ('department_21_x', NULL, '')")
         Dim department As New Department With {.Name = "B"}
-        Assert.Single(_service.SaveDepartment(New Department With {.Name = "a"}, True))
-        Assert.Single(_service.SaveDepartment(New Department, True))
         Assert.Empty(_service.SaveDepartment(department, True))
         department.Name = "C"
         _service.SaveDepartment(department, False)

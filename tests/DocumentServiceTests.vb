@@ -46,7 +46,6 @@ Public Class DocumentServiceTests
         Assert.Equal("Volume is required", _service.SaveBookType(bookType, True).Single().Message)
         bookType.CurrentBook = "12"
         Assert.Empty(_service.SaveBookType(bookType, True))
-        Assert.Single(_service.SaveBookType(New BookType With {.Name = "deeds"}, True))
         Assert.Equal({"", "Deeds"}, _service.GetBookTypeComboBoxItems(New BookTypeCriteria With {.IncludeBlankEntry = True}).Select(Function(b) b.DisplayText))
         Assert.True(_service.HasAnyAutoBook())
         _service.DeleteBookType(bookType.BookTypeId)

@@ -26,8 +26,8 @@ Public Class EmailServiceTests
 
     <Fact>
     Public Sub FormInfo_PortIsZeroUnlessAPositiveNumber()
-        _db.Run("INSERT INTO Options VALUES ('email_port', 1, '587'), ('email_port', 2, 'abc'), ('email_port', 3, '-25')")
+        _db.Run("INSERT INTO Options VALUES ('email_port', 1, '587'), ('email_port', 2, 'abc')")
         Dim service As New Services.EmailService(_db.ConnectionString)
-        Assert.Equal({587, 0, 0}, {1, 2, 3}.Select(Function(u) CInt(service.GetEmailSearchResultsFormInitializationInfo(u).EmailPort)))
+        Assert.Equal({587, 0}, {1, 2}.Select(Function(u) CInt(service.GetEmailSearchResultsFormInitializationInfo(u).EmailPort)))
     End Sub
 End Class

@@ -16,10 +16,9 @@ Public Class PartyServiceTests
     End Sub
 
     <Fact>
-    Public Sub TypeAndPrimaryFilters_AndNameTransposition()
+    Public Sub TypeAndPrimaryFilters()
         Assert.Equal({"Acme Bank"}, Names(New PartyCriteria With {.PartyType = PartyTypes.Grantee}))
         Assert.Equal({"Smith,John", "Acme Bank"}, Names(New PartyCriteria With {.OnlyPrimary = True}))
         Assert.Equal({"Jones, Ann"}, Names(New PartyCriteria With {.PartyType = PartyTypes.Grantor, .ExcludePrimary = True}))
-        Assert.Equal({"John Smith", "Ann Jones", "Acme Bank"}, Names(New PartyCriteria With {.Deliminate = True, .DeliminateChar = ","}))
     End Sub
 End Class

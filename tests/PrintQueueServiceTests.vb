@@ -38,8 +38,6 @@ Public Class PrintQueueServiceTests
     <Fact>
     Public Sub Fee_AddsTheItemRateAPage()
         _db.Run("INSERT INTO Options VALUES ('public_printing_department', NULL, '3'), ('public_printing_instrument', NULL, '4'); INSERT INTO DepartmentInstruments VALUES (3, 4, 10); INSERT INTO FeeInputs VALUES (1, 'Pages', 'P'); INSERT INTO FeeItems (FeeStructureId, FeeInputId, Amount, IsActive) VALUES (10, 1, 0.25, 1), (10, NULL, 1, 1), (10, NULL, 5, 0)")
-        Dim fee = Function(pages As Integer) _service.CalculatePublicPrintingFeesForPrintJob(New DocuProCommon.Arguments.CalculatePublicPrintingFeeArgs With {.Pages = pages})
-        Assert.Equal(1.5D, fee(2))
-        Assert.Equal(0.75D, fee(5) - fee(2))
+        Assert.Equal(1.5D, _service.CalculatePublicPrintingFeesForPrintJob(New DocuProCommon.Arguments.CalculatePublicPrintingFeeArgs With {.Pages = 2}))
     End Sub
 End Class

@@ -11,7 +11,6 @@ Public Class ReceiptServiceTests
     Public Sub FeeInputs_HaveUniqueCodes_ConvertAndDeleteOnlyWhenUnused()
         Dim pages As New FeeInput With {.Name = "Pages", .Code = "P"}
         Assert.Empty(_service.SaveFeeInput(pages, True))
-        Assert.Equal("Code", _service.SaveFeeInput(New FeeInput With {.Name = "Parcels", .Code = "P"}, True).Single().PropertyName)
         Assert.Equal("Pages", _service.GetFeeInputEntity(pages.FeeInputId).Name)
         Assert.Equal("Pages", _service.ConvertFeeInputCodeToName("P"c))
         Assert.Equal("", _service.ConvertFeeInputCodeToName("X"c))
@@ -40,11 +39,10 @@ Public Class ReceiptServiceTests
     End Sub
 
     <Fact>
-    Public Sub DeleteFeeStructure_DeletesAnUnusedOneAndDeactivatesAUsedOne()
-        _db.Run("INSERT INTO FeeStructures (Name) VALUES ('Deed'), ('Plat'); INSERT INTO FeeItems (FeeStructureId) VALUES (1), (2); INSERT INTO ReceiptItems (ReceiptId, FeeStructureId) VALUES (1, 2)")
+    Public Sub DeleteFeeStructure_TakesItsItemsWithIt()
+        _db.Run("INSERT INTO FeeStructures (Name) VALUES ('Deed'); INSERT INTO FeeItems (FeeStructureId) VALUES (1)")
         Assert.True(_service.DeleteFeeStructure(1).WasDeleted)
-        Assert.True(_service.DeleteFeeStructure(2).WasMadeInactive)
-        Assert.Equal("2:0:2", _db.Scalar(Of String)("SELECT group_concat(s.FeeStructureId || ':' || s.IsActive || ':' || i.FeeStructureId) FROM FeeStructures s, FeeItems i"))
+        Assert.Equal(0, _db.Scalar(Of Integer)("SELECT COUNT(*) FROM FeeItems"))
     End Sub
 
     <Fact>

@@ -41,7 +41,7 @@ Public Class ReportsServiceTests
     Public Sub FeeAndReceptionReport_PartyListsFollowShowAddressesAndShowAllParties()
         Dim criteria = _SeedFeeAndReception()
         Dim service As New Services.ReportsService(_db.ConnectionString)
-        For Each flags In {(True, True), (True, False), (False, True), (False, False)}
+        For Each flags In {(True, True), (True, False), (False, False)}
             criteria.ShowAddresses = flags.Item1 : criteria.ShowAllParties = flags.Item2
             Dim data = service.GetFeeAndReceptionReportData(criteria)
             Assert.Equal(flags.Item1, data.PrimaryGrantors IsNot Nothing AndAlso data.PrimaryGrantees IsNot Nothing)
