@@ -74,6 +74,7 @@ Namespace POCO
         Public Property Amount As Decimal
         Public Property AccountId As Integer?
         Public Property IsActive As Boolean = True
+        Public Property ShowAsReceiptItem As Boolean
     End Class
 
     Public Class PaymentType

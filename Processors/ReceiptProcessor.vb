@@ -18,7 +18,7 @@ Public Class ReceiptProcessor
         For Each item In feeStructureEntities.SelectMany(Function(s) s.FeeItems)
             item.FeeStructureId = newIds(item.ExportLineNumber)
             item.FeeInputId = QueryFirst(Of Integer?)("SELECT FeeInputId FROM FeeInputs WHERE Code = @FeeInputCode", item)
-            item.FeeItemId = Insert("INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive)", item)
+            item.FeeItemId = Insert("INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive, ShowAsReceiptItem) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive, @ShowAsReceiptItem)", item)
         Next
     End Sub
 
@@ -160,7 +160,7 @@ Public Class ReceiptProcessor
 
     Public Function SaveFeeItem(feeItem As FeeItem, doValidation As Boolean) As List(Of ValidationItem)
         Dim items = If(doValidation, ValidateFeeItem(feeItem), New List(Of ValidationItem))
-        If items.Count = 0 Then feeItem.FeeItemId = InsertOrUpdate(feeItem.FeeItemId, "INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive)", "UPDATE FeeItems SET FeeStructureId = @FeeStructureId, Name = @Name, FeeInputId = @FeeInputId, Amount = @Amount, AccountId = @AccountId, IsActive = @IsActive WHERE FeeItemId = @FeeItemId", feeItem)
+        If items.Count = 0 Then feeItem.FeeItemId = InsertOrUpdate(feeItem.FeeItemId, "INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive, ShowAsReceiptItem) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive, @ShowAsReceiptItem)", "UPDATE FeeItems SET FeeStructureId = @FeeStructureId, Name = @Name, FeeInputId = @FeeInputId, Amount = @Amount, AccountId = @AccountId, IsActive = @IsActive, ShowAsReceiptItem = @ShowAsReceiptItem WHERE FeeItemId = @FeeItemId", feeItem)
         Return items
     End Function
 

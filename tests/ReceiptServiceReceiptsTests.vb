@@ -5,7 +5,7 @@ Public Class ReceiptServiceReceiptsTests
 
     Public Sub New()
         _db.Run("INSERT INTO Customers (CustomerId, Name) VALUES (1, 'Acme'); INSERT INTO Accounts (AccountId, Name) VALUES (1, 'Recording'), (2, 'Refunds'); INSERT INTO ReceiptAdjustmentTypes VALUES (1, 'Correction', 1, 0), (2, 'Refund', 2, 1); " &
-                "INSERT INTO FeeItems (FeeItemId, FeeStructureId, Name, FeeInputId, ShowAsReceiptItem) VALUES (1, 1, 'Base', NULL, 0), (2, 1, 'Page', 1, 1); INSERT INTO ReceiptItems VALUES (1, 1, NULL, 1), (2, 1, NULL, 1); " &
+                "INSERT INTO FeeItems (FeeItemId, FeeStructureId, Name) VALUES (1, 1, 'Base'); INSERT INTO ReceiptItems VALUES (1, 1, NULL, 1), (2, 1, NULL, 1); " &
                 "INSERT INTO Receipts (ReceiptId, ReceiptNumber, CustomerId) VALUES (1, 7, 1); INSERT INTO ReceiptInputs VALUES (1, 1, 1, 3); INSERT INTO ReceiptFeeItems VALUES (1, 1, 1, 10), (2, 1, 2, 6), (3, 2, 1, 10); " &
                 "INSERT INTO Transactions (ReceiptId, Amount, AccountId, TransactionDate) VALUES (1, 26, 1, '2024-05-01 09:00:00')")
         _service = New Services.ReceiptService(_db.ConnectionString)
@@ -27,6 +27,7 @@ Public Class ReceiptServiceReceiptsTests
 
     <Fact>
     Public Sub ReceiptFeeDetail()
+        _service.SaveFeeItem(New FeeItem With {.FeeStructureId = 1, .Name = "Page", .FeeInputId = 1, .ShowAsReceiptItem = True}, False)
         Assert.Equal({"Base 20", "Page 6"}, _service.GetReceiptReportFeeItems(1).Select(Function(f) f.Name & " " & f.Amount))
         Dim line = _service.GetFeeItemsToBeViewedAsReceiptLineItems(1).Single()
         Assert.Equal((2, 3D, 6D), (line.FeeItemId, line.Quantity.Value, line.Amount))

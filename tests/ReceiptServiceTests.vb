@@ -47,7 +47,7 @@ Public Class ReceiptServiceTests
 
     <Fact>
     Public Sub FeeSetupExport_ReadBackIntoAnEmptyDatabase_GivesTheSameSetup()
-        _db.Run("INSERT INTO FeeInputs (Name, Code) VALUES ('Pages', 'P'), ('Lots', 'L'); INSERT INTO FeeStructures (Name) VALUES ('Deed'), ('Plat'); INSERT INTO FeeItems (FeeStructureId, FeeInputId, Amount, AccountId, IsActive) VALUES (1, 1, 1.5, 1, 1), (1, NULL, 10, 1, 0), (2, 2, 4, 1, 1)")
+        _db.Run("INSERT INTO FeeInputs (Name, Code) VALUES ('Pages', 'P'), ('Lots', 'L'); INSERT INTO FeeStructures (Name) VALUES ('Deed'), ('Plat'); INSERT INTO FeeItems (FeeStructureId, FeeInputId, Amount, AccountId, IsActive, ShowAsReceiptItem) VALUES (1, 1, 1.5, 1, 1, 1), (1, NULL, 10, 1, 0, 0), (2, 2, 4, 1, 1, 0)")
         Dim ids As New List(Of Integer) From {1}
         Dim json = Text.Json.JsonSerializer.Serialize(_service.GetFeeInputSetupDataForExport(ids))
         Dim file = Text.Json.JsonSerializer.Deserialize(Of DocuProCommon.ExportClasses.FeeStructures.FeeSetupExport)(json)
