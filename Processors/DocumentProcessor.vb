@@ -185,9 +185,8 @@ Public Class DocumentProcessor
         Dim where = "1 = 1"
         If documentIds IsNot Nothing Then where &= " AND d.DocumentId IN @documentIds"
         If departmentIds IsNot Nothing Then where &= " AND d.DepartmentId IN @departmentIds"
-        If startDate.HasValue Then where &= " AND d.RecordedDate >= @startDate"
-        If endDate.HasValue Then where &= " AND d.RecordedDate < @endDate"
-        Return Query(Of T)("SELECT " & columns & " FROM Documents d LEFT JOIN Departments dp ON dp.DepartmentId = d.DepartmentId LEFT JOIN Instruments i ON i.InstrumentId = d.InstrumentId WHERE " & where & " ORDER BY d.RecordedDate, d.DocumentId", New With {documentIds, departmentIds, startDate, .endDate = endDate?.Date.AddDays(1)})
+        where &= " AND " & InDateRange("d.RecordedDate", "startDate", "endDate")
+        Return Query(Of T)("SELECT " & columns & " FROM Documents d LEFT JOIN Departments dp ON dp.DepartmentId = d.DepartmentId LEFT JOIN Instruments i ON i.InstrumentId = d.InstrumentId WHERE " & where & " ORDER BY d.RecordedDate, d.DocumentId", New With {documentIds, departmentIds, startDate, endDate})
     End Function
 
     ''' <summary>The next book number: the trailing digits (Numeric) or capital letters (Alphabetic) counted up, "99" to "100", "Z" to "AA".</summary>

@@ -56,6 +56,11 @@ Public MustInherit Class ProcessorBase
         Return items
     End Function
 
+    ''' <summary>SQL keeping the rows whose column falls on a calendar day from @start to @end, both days whole, whether stored with a time or not; a parameter that is NULL leaves its side open.</summary>
+    Protected Shared Function InDateRange(column As String, startParameter As String, endParameter As String) As String
+        Return $"(@{startParameter} IS NULL OR date({column}) >= date(@{startParameter})) AND (@{endParameter} IS NULL OR date({column}) <= date(@{endParameter}))"
+    End Function
+
     ''' <summary>
     ''' VB merges anonymous types whose member names differ only in case, so a member can reach Dapper
     ''' spelled otherwise than the SQL spells it, and SQLite matches parameter names exactly. The

@@ -318,7 +318,7 @@ Public Class ReceiptProcessor
         Execute("UPDATE Receipts SET IsVoid = 1 WHERE ReceiptId = @ReceiptId; UPDATE Transactions SET IsVoid = 1 WHERE ReceiptId = @ReceiptId", args)
     End Sub
 
-    Private Const InPeriod As String = "t.IsVoid = 0 AND t.TransactionDate >= @StartDate AND t.TransactionDate < date(@EndDate, '+1 day')"
+    Private Shared ReadOnly InPeriod As String = "t.IsVoid = 0 AND " & InDateRange("t.TransactionDate", "StartDate", "EndDate")
 
     ''' <summary>Issues the next receipt number; the counter starts from the highest number already on a receipt.</summary>
     Private Function _NextReceiptNumber() As Integer

@@ -37,7 +37,7 @@ Public Class ReportsProcessor
 
     ''' <summary>The documents the criteria select; restricted ones only for a user holding view_res.</summary>
     Private Function _FeeAndReceptionDocumentsSql(criteria As FeeAndReceptionReportCriteria(Of FeeAndReceptionReportIntermediateItem), columns As String) As String
-        Dim sql = "SELECT " & columns & " FROM Documents d LEFT JOIN Instruments i ON i.InstrumentId = d.InstrumentId WHERE (@RecordedDateStart IS NULL OR d.RecordedDate >= @RecordedDateStart) AND (@RecordedDateEnd IS NULL OR d.RecordedDate < date(@RecordedDateEnd, '+1 day'))"
+        Dim sql = "SELECT " & columns & " FROM Documents d LEFT JOIN Instruments i ON i.InstrumentId = d.InstrumentId WHERE " & InDateRange("d.RecordedDate", "RecordedDateStart", "RecordedDateEnd")
         If criteria.DepartmentIds?.Count > 0 Then sql &= " AND d.DepartmentId IN @DepartmentIds"
         If criteria.InstrumentIds?.Count > 0 Then sql &= " AND d.InstrumentId IN @InstrumentIds"
         If criteria.InstrumentGroupIds?.Count > 0 Then sql &= " AND i.InstrumentGroupId IN @InstrumentGroupIds"
@@ -55,7 +55,7 @@ Public Class ReportsProcessor
     End Function
 
     Public Function GetReceiptAdjustmentReportItems(criteria As AdjustmentReportCriteria) As List(Of AdjustmentReportItem)
-        Return Query(Of AdjustmentReportItem)("SELECT t.TransactionId, t.ReceiptId, a.Name AS AdjustmentType, t.Amount, t.TransactionDate FROM Transactions t JOIN ReceiptAdjustmentTypes a ON a.ReceiptAdjustmentTypeId = t.ReceiptAdjustmentTypeId WHERE t.IsVoid = 0 AND t.TransactionDate >= @start AND t.TransactionDate < @endExclusive ORDER BY t.TransactionDate, t.TransactionId", New With {.start = criteria.StartDate.Date, .endExclusive = criteria.EndDate.Date.AddDays(1)})
+        Return Query(Of AdjustmentReportItem)("SELECT t.TransactionId, t.ReceiptId, a.Name AS AdjustmentType, t.Amount, t.TransactionDate FROM Transactions t JOIN ReceiptAdjustmentTypes a ON a.ReceiptAdjustmentTypeId = t.ReceiptAdjustmentTypeId WHERE t.IsVoid = 0 AND " & InDateRange("t.TransactionDate", "StartDate", "EndDate") & " ORDER BY t.TransactionDate, t.TransactionId", criteria)
     End Function
 
     ''' <summary>Summed per adjustment type; affectsCash True keeps the types that move cash, False the others, Nothing all.</summary>
@@ -63,12 +63,14 @@ Public Class ReportsProcessor
         Return Query(Of AdjustmentSummaryItem)("SELECT a.Name AS AdjustmentType, SUM(t.Amount) AS Total FROM Transactions t JOIN ReceiptAdjustmentTypes a ON a.ReceiptAdjustmentTypeId = t.ReceiptAdjustmentTypeId WHERE CAST(t.TransactionId AS TEXT) IN @adjustmentTransactionIds AND (@affectsCash IS NULL OR a.AffectsCash = @affectsCash) GROUP BY a.ReceiptAdjustmentTypeId, a.Name ORDER BY a.Name", New With {adjustmentTransactionIds, affectsCash})
     End Function
 
+    ''' <summary>Each revenue account's fees on receipts not voided and dated in the period, plus its adjustments not voided in the period.</summary>
     Public Function GetRevenueSummaryReportData(criteria As RevenueSummaryReportCriteria(Of RevenueSummaryReportItem)) As List(Of RevenueSummaryReportItem)
-        Return Query(Of RevenueSummaryReportItem)("SELECT a.AccountId, a.Name AS AccountName, SUM(t.Amount) AS Total FROM Transactions t JOIN Accounts a ON a.AccountId = t.AccountId WHERE a.AccountType = @revenue AND t.IsVoid = 0 AND t.TransactionDate >= @start AND t.TransactionDate < @endExclusive GROUP BY a.AccountId, a.Name ORDER BY a.Name", New With {.revenue = RevenueAccountTypes.Revenue, .start = criteria.StartDate.Date, .endExclusive = criteria.EndDate.Date.AddDays(1)})
+        Return Query(Of RevenueSummaryReportItem)("SELECT a.AccountId, a.Name AS AccountName, SUM(x.Amount) AS Total FROM (SELECT fi.AccountId, rf.Amount FROM ReceiptFeeItems rf JOIN FeeItems fi ON fi.FeeItemId = rf.FeeItemId JOIN ReceiptItems ri ON ri.ReceiptItemId = rf.ReceiptItemId JOIN Receipts r ON r.ReceiptId = ri.ReceiptId WHERE r.IsVoid = 0 AND " & InDateRange("r.ReceiptDate", "StartDate", "EndDate") &
+                                                  " UNION ALL SELECT t.AccountId, t.Amount FROM Transactions t WHERE t.ReceiptAdjustmentTypeId IS NOT NULL AND t.IsVoid = 0 AND " & InDateRange("t.TransactionDate", "StartDate", "EndDate") & ") x JOIN Accounts a ON a.AccountId = x.AccountId WHERE a.AccountType = @revenue GROUP BY a.AccountId, a.Name ORDER BY a.Name", New With {.revenue = RevenueAccountTypes.Revenue, criteria.StartDate, criteria.EndDate})
     End Function
 
     Public Function GetBirthDeathRecords(criteria As BirthDeathRecordsReportCriteria) As List(Of BirthDeathRecordsData)
-        Return Query(Of BirthDeathRecordsData)("SELECT * FROM BirthDeathRecords WHERE (@RecordType IS NULL OR RecordType = @RecordType) AND (@StartDate IS NULL OR EventDate >= @StartDate) AND (@EndDate IS NULL OR EventDate <= @EndDate) ORDER BY EventDate, Name", criteria)
+        Return Query(Of BirthDeathRecordsData)("SELECT * FROM BirthDeathRecords WHERE (@RecordType IS NULL OR RecordType = @RecordType) AND " & InDateRange("EventDate", "StartDate", "EndDate") & " ORDER BY EventDate, Name", criteria)
     End Function
 
     Public Function GetReportDefinitionComboBoxItemsByReportType(reportType As ReportTypes) As List(Of StandardComboBoxItem)

@@ -7,7 +7,7 @@ Public Class ReportsServiceTests
     Private Function _SeedFeeAndReception() As FeeAndReceptionReportCriteria(Of FeeAndReceptionReportIntermediateItem)
         _db.Run("INSERT INTO Users (UserId, UserName) VALUES (1, 'clerk'), (2, 'boss'); INSERT INTO UserSecurityKeys VALUES (2, 'view_res');
             INSERT INTO Instruments (InstrumentId, Name) VALUES (1, 'Deed'), (2, 'Lien');
-            INSERT INTO Documents (DocumentId, DocumentNumber, DepartmentId, InstrumentId, RecordedDate, IsRestricted) VALUES (1, 'R-1', 1, 1, '2026-02-01 09:00:00', 0), (2, 'R-2', 1, 2, '2026-02-01 10:00:00', 1), (3, 'R-3', 1, 1, '2026-02-01 11:00:00', 0), (4, 'R-4', 2, 1, '2026-02-01 12:00:00', 0), (5, 'OLD', 1, 1, '2025-01-01', 0);
+            INSERT INTO Documents (DocumentId, DocumentNumber, DepartmentId, InstrumentId, RecordedDate, IsRestricted) VALUES (1, 'R-1', 1, 1, '2026-02-01', 0), (2, 'R-2', 1, 2, '2026-02-01 10:00:00', 1), (3, 'R-3', 1, 1, '2026-02-01 11:00:00', 0), (4, 'R-4', 2, 1, '2026-02-01 12:00:00', 0), (5, 'OLD', 1, 1, '2025-01-01', 0);
             INSERT INTO Parties (DocumentId, PartyType, Name, IsPrimary) VALUES (1, 1, 'Smith,John', 1), (1, 1, 'Doe,Jane', 0), (1, 2, 'Bank,First', 1);
             INSERT INTO Legals (DocumentId, Description) VALUES (1, 'Lot 4');
             INSERT INTO RelatedDocuments VALUES (1, 5);
@@ -106,8 +106,11 @@ Public Class ReportsServiceTests
     End Sub
 
     <Fact>
-    Public Sub RevenueSummary_SumsEachRevenueAccountAndLeavesOutVoids()
-        _db.Run("INSERT INTO Accounts (AccountId, Name, AccountType) VALUES (1, 'Recording', 1), (2, 'Escrow', 2); INSERT INTO Transactions (Amount, AccountId, TransactionDate, IsVoid) VALUES (10, 1, '2026-05-01 08:00:00', 0), (4, 1, '2026-05-31 17:00:00', 0), (99, 1, '2026-05-02 08:00:00', 1), (50, 2, '2026-05-02 08:00:00', 0), (7, 1, '2026-06-01 08:00:00', 0)")
+    Public Sub RevenueSummary_SumsEachRevenueAccountsFeesAndAdjustmentsLeavingOutVoids()
+        _db.Run("INSERT INTO Accounts (AccountId, Name, AccountType) VALUES (1, 'Recording', 1), (2, 'Escrow', 2); INSERT INTO FeeItems (FeeItemId, FeeStructureId, AccountId) VALUES (1, 1, 1), (2, 1, 2);
+            INSERT INTO Receipts (ReceiptId, ReceiptDate, IsVoid) VALUES (1, '2026-05-31 17:00:00', 0), (2, '2026-05-02', 1), (3, '2026-06-01', 0); INSERT INTO ReceiptItems (ReceiptItemId, ReceiptId) VALUES (1, 1), (2, 2), (3, 3);
+            INSERT INTO ReceiptFeeItems (ReceiptItemId, FeeItemId, Amount) VALUES (1, 1, 10), (1, 2, 50), (2, 1, 99), (3, 1, 7);
+            INSERT INTO Transactions (Amount, AccountId, ReceiptAdjustmentTypeId, TransactionDate, IsVoid) VALUES (4, 1, 1, '2026-05-01', 0), (9, 1, 1, '2026-05-02 08:00:00', 1)")
         Dim service As New Services.ReportsService(_db.ConnectionString)
         Dim rows = service.GetRevenueSummaryReportData(New RevenueSummaryReportCriteria(Of RevenueSummaryReportItem) With {.StartDate = #5/1/2026#, .EndDate = #5/31/2026#})
         Assert.Equal("Recording", rows.Single().AccountName)
@@ -118,7 +121,7 @@ Public Class ReportsServiceTests
     Public Sub BirthDeathRecords_SelectsByTypeAndDates()
         _db.Run("INSERT INTO BirthDeathRecords VALUES (1, 'Birth', 'Ann', '2026-01-02', 'Town'), (2, 'Death', 'Bob', '2026-01-03', 'Town'), (3, 'Birth', 'Cy', '2025-12-30', 'Town')")
         Dim service As New Services.ReportsService(_db.ConnectionString)
-        Dim births = service.GetBirthDeathRecords(New BirthDeathRecordsReportCriteria With {.RecordType = "Birth", .StartDate = #1/1/2026#})
+        Dim births = service.GetBirthDeathRecords(New BirthDeathRecordsReportCriteria With {.RecordType = "Birth", .StartDate = #1/2/2026#})
         Assert.Equal("Ann", births.Single().Name)
         Assert.Equal(3, service.GetBirthDeathRecords(New BirthDeathRecordsReportCriteria).Count)
     End Sub
