@@ -9,7 +9,7 @@ Public Class CustomeFieldsProcessor
     End Sub
 
     Public Sub DeleteCustomFieldGroup(fieldGroup As CustomFieldGroup)
-        Execute("DELETE FROM CustomFields WHERE CustomFieldGroupId = @CustomFieldGroupId; DELETE FROM CustomFieldGroups WHERE CustomFieldGroupId = @CustomFieldGroupId", New With {fieldGroup.CustomFieldGroupId})
+        Execute("DELETE FROM CustomFields WHERE CustomFieldGroupId = @CustomFieldGroupId; DELETE FROM CustomFieldGroupInstruments WHERE CustomFieldGroupId = @CustomFieldGroupId; DELETE FROM CustomFieldGroups WHERE CustomFieldGroupId = @CustomFieldGroupId", New With {fieldGroup.CustomFieldGroupId})
     End Sub
 
     Public Function GetCustomFieldsGroupList() As List(Of CustomFieldGroup)

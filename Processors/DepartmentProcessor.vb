@@ -14,7 +14,7 @@ Public Class DepartmentProcessor
             Return New List(Of ValidationItem) From {New ValidationItem("DepartmentId", "Documents are recorded in this department; it cannot be deleted.")}
         End If
         Dim optionPrefix = "department_" & departmentId & "_"
-        Execute("DELETE FROM Options WHERE substr(OptionKey, 1, length(@optionPrefix)) = @optionPrefix; DELETE FROM DepartmentInstruments WHERE DepartmentId = @departmentId; DELETE FROM Departments WHERE DepartmentId = @departmentId", New With {departmentId, optionPrefix})
+        Execute("DELETE FROM Options WHERE substr(OptionKey, 1, length(@optionPrefix)) = @optionPrefix; DELETE FROM DepartmentInstruments WHERE DepartmentId = @departmentId; DELETE FROM UserDepartments WHERE DepartmentId = @departmentId; DELETE FROM Departments WHERE DepartmentId = @departmentId", New With {departmentId, optionPrefix})
         Return New List(Of ValidationItem)
     End Function
 
@@ -38,7 +38,7 @@ Public Class DepartmentProcessor
         Return QueryFirst(Of FeeStructure)("SELECT f.* FROM FeeStructures f JOIN DepartmentInstruments di ON di.FeeStructureId = f.FeeStructureId WHERE di.DepartmentId = @departmentId AND di.InstrumentId = @instrumentId", New With {departmentId, instrumentId})
     End Function
 
-    ''' <summary>A department never reset (no year recorded) counts as reset in an earlier year.</summary>
+    ''' <summary>A department never reset (no year recorded) counts as reset in an earlier year; a new one is saved as reset in its year.</summary>
     Public Sub ResetNextAvailableDocumentNumberForApplicableDepartments()
         Execute("UPDATE Departments SET NextAvailableDocumentNumber = IncrementalStartNumber, LastIncrementalResetYear = @year WHERE ResetIncrementalAnnually = 1 AND (LastIncrementalResetYear IS NULL OR LastIncrementalResetYear < @year)", New With {.year = Date.Today.Year})
     End Sub
@@ -51,7 +51,7 @@ Public Class DepartmentProcessor
 
     Public Function SaveDepartment(department As Department, doValidation As Boolean) As List(Of ValidationItem)
         Dim problems = If(doValidation, ValidateRequiredAndUnique("Departments", "DepartmentId", department.DepartmentId, "Name", department.Name), New List(Of ValidationItem))
-        If problems.Count = 0 Then department.DepartmentId = InsertOrUpdate(department.DepartmentId, "INSERT INTO Departments (Name, IsActive, ResetIncrementalAnnually, IncrementalStartNumber, NextAvailableDocumentNumber) VALUES (@Name, @IsActive, @ResetIncrementalAnnually, @IncrementalStartNumber, @NextAvailableDocumentNumber)", "UPDATE Departments SET Name = @Name, IsActive = @IsActive, ResetIncrementalAnnually = @ResetIncrementalAnnually, IncrementalStartNumber = @IncrementalStartNumber, NextAvailableDocumentNumber = @NextAvailableDocumentNumber WHERE DepartmentId = @DepartmentId", department)
+        If problems.Count = 0 Then department.DepartmentId = InsertOrUpdate(department.DepartmentId, "INSERT INTO Departments (Name, IsActive, ResetIncrementalAnnually, IncrementalStartNumber, NextAvailableDocumentNumber, LastIncrementalResetYear) VALUES (@Name, @IsActive, @ResetIncrementalAnnually, @IncrementalStartNumber, @NextAvailableDocumentNumber, CAST(strftime('%Y', 'now', 'localtime') AS INTEGER))", "UPDATE Departments SET Name = @Name, IsActive = @IsActive, ResetIncrementalAnnually = @ResetIncrementalAnnually, IncrementalStartNumber = @IncrementalStartNumber, NextAvailableDocumentNumber = @NextAvailableDocumentNumber WHERE DepartmentId = @DepartmentId", department)
         Return problems
     End Function
 End Class

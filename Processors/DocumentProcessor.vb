@@ -13,7 +13,7 @@ Public Class DocumentProcessor
     End Sub
 
     Public Sub DeleteBookType(bookTypeID As Integer)
-        Execute("DELETE FROM BookTypes WHERE BookTypeId = @bookTypeId", New With {.bookTypeId = bookTypeID})
+        Execute("DELETE FROM BookTypeInstruments WHERE BookTypeId = @bookTypeId; DELETE FROM BookTypes WHERE BookTypeId = @bookTypeId", New With {.bookTypeId = bookTypeID})
     End Sub
 
     Public Function DoesDocumentExist(documentId As Integer) As Boolean

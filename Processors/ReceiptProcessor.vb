@@ -17,7 +17,7 @@ Public Class ReceiptProcessor
         Next
         For Each item In feeStructureEntities.SelectMany(Function(s) s.FeeItems)
             item.FeeStructureId = newIds(item.ExportLineNumber)
-            item.FeeInputId = QueryFirst(Of Integer?)("SELECT FeeInputId FROM FeeInputs WHERE Code = @FeeInputCode", item)
+            item.FeeInputId = QueryFirst(Of Integer?)("SELECT FeeInputId FROM FeeInputs WHERE Code = @FeeInputCode COLLATE NOCASE", item)
             item.FeeItemId = Insert("INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive, ShowAsReceiptItem) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive, @ShowAsReceiptItem)", item)
         Next
     End Sub
@@ -27,7 +27,7 @@ Public Class ReceiptProcessor
     End Sub
 
     Public Function ConvertFeeInputCodeToName(feeInputCode As Char) As String
-        Return If(QueryFirst(Of String)("SELECT Name FROM FeeInputs WHERE Code = @feeInputCode", New With {.feeInputCode = CStr(feeInputCode)}), "")
+        Return If(QueryFirst(Of String)("SELECT Name FROM FeeInputs WHERE Code = @feeInputCode COLLATE NOCASE", New With {.feeInputCode = CStr(feeInputCode)}), "")
     End Function
 
     Public Function DeleteCashDrawer(cashDrawerId As Integer) As DeleteModelThatCanBeMadeInactiveResult
@@ -35,8 +35,8 @@ Public Class ReceiptProcessor
     End Function
 
     Public Function DeleteFeeInput(feeInputId As Integer, feeInputCode As String) As List(Of ValidationItem)
-        If QueryFirst(Of Integer)("SELECT COUNT(*) FROM FeeItems WHERE FeeInputId = @feeInputId", New With {feeInputId}) > 0 Then
-            Return New List(Of ValidationItem) From {New ValidationItem("FeeInputId", $"Fee input '{feeInputCode}' is used by fee items and can't be deleted.")}
+        If QueryFirst(Of Integer)("SELECT (SELECT COUNT(*) FROM FeeItems WHERE FeeInputId = @feeInputId) + (SELECT COUNT(*) FROM ReceiptInputs WHERE FeeInputId = @feeInputId)", New With {feeInputId}) > 0 Then
+            Return New List(Of ValidationItem) From {New ValidationItem("FeeInputId", $"Fee input '{feeInputCode}' is used by fee items or receipts and can't be deleted.")}
         End If
         Execute("DELETE FROM FeeInputs WHERE FeeInputId = @feeInputId", New With {feeInputId})
         Return New List(Of ValidationItem)
@@ -49,11 +49,8 @@ Public Class ReceiptProcessor
     End Function
 
     Public Function DeletePaymentType(paymentTypeID As Integer) As List(Of ValidationItem)
-        If QueryFirst(Of Integer)("SELECT COUNT(*) FROM Transactions WHERE PaymentTypeId = @paymentTypeId", New With {.paymentTypeId = paymentTypeID}) > 0 Then
-            Return New List(Of ValidationItem) From {New ValidationItem("PaymentTypeId", "This payment type is used by transactions and can't be deleted.")}
-        End If
-        Execute("DELETE FROM PaymentTypes WHERE PaymentTypeId = @paymentTypeId", New With {.paymentTypeId = paymentTypeID})
-        Return New List(Of ValidationItem)
+        If _DeleteOrMakeInactive("PaymentTypes", "PaymentTypeId", paymentTypeID, "SELECT COUNT(*) FROM Transactions WHERE PaymentTypeId = @rowId").WasDeleted Then Return New List(Of ValidationItem)
+        Return New List(Of ValidationItem) From {New ValidationItem("PaymentTypeId", "This payment type is used by transactions; it was made inactive instead of deleted.")}
     End Function
 
     Public Sub DeleteReceiptAdjustmentType(receiptAdjustmentTypeID As Integer)
@@ -114,7 +111,7 @@ Public Class ReceiptProcessor
     End Function
 
     Public Function GetMatchingFeeStructures(feeStructureNamesToFind As List(Of String)) As List(Of String)
-        Return Query(Of String)("SELECT Name FROM FeeStructures WHERE Name IN @feeStructureNamesToFind", New With {feeStructureNamesToFind})
+        Return Query(Of String)("SELECT Name FROM FeeStructures WHERE Name COLLATE NOCASE IN @feeStructureNamesToFind", New With {feeStructureNamesToFind})
     End Function
 
     Public Function GetReceiptAdjustmentTypes(criteria As ReceiptAdjustmentTypeCriteria) As List(Of ReceiptAdjustmentType)
@@ -126,8 +123,8 @@ Public Class ReceiptProcessor
     End Function
 
     Public Function GetUnmatchedFeeInputs(feeInputCodesToCheck As List(Of String)) As List(Of String)
-        Dim known = Query(Of String)("SELECT Code FROM FeeInputs WHERE Code IN @feeInputCodesToCheck", New With {feeInputCodesToCheck})
-        Return feeInputCodesToCheck.Except(known).ToList()
+        Dim known = Query(Of String)("SELECT Code FROM FeeInputs WHERE Code COLLATE NOCASE IN @feeInputCodesToCheck", New With {feeInputCodesToCheck})
+        Return feeInputCodesToCheck.Except(known, StringComparer.OrdinalIgnoreCase).ToList()
     End Function
 
     Public Function IsReferenceRequiredForPaymentType(paymentTypeId As Integer) As Boolean

@@ -81,7 +81,7 @@ Public Class DepartmentService
 
     Public Function GetDepartmentName(ByVal departmentId As Integer) As String
         ' The id is checked before the department processor is built or queried.
-        Argument.IsNumericAndGreaterThanZero(departmentId, departmentId)
+        Argument.IsNumericAndGreaterThanZero(departmentId, "departmentId")
         Return _DepartmentProcessor.Value.GetDepartmentName(departmentId)
     End Function
 

@@ -10,7 +10,7 @@ Public Class ArgumentTests
 
     <Fact>
     Public Sub IsNumericAndGreaterThanZero_RefusesZeroAndNegative()
-        Assert.Throws(Of ArgumentException)(Sub() Call New Services.DepartmentService(Unreachable).GetDepartmentName(0))
+        Assert.Equal("departmentId", Assert.Throws(Of ArgumentException)(Sub() Call New Services.DepartmentService(Unreachable).GetDepartmentName(0)).ParamName)
         Assert.Throws(Of ArgumentException)(Sub() Call New Services.DocumentService(Unreachable).IsDocumentNumberInUseForDepartment("100", -1))
     End Sub
 End Class

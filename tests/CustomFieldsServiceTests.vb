@@ -9,8 +9,9 @@ Public Class CustomFieldsServiceTests
         Assert.Empty(service.SaveCustomFieldGroup(group, True))
         Assert.Equal({"Filed", "Amount"}, service.GetCustomFieldsGroupList().Single().CustomFields.Select(Function(f) f.Name))
         Assert.Equal(5, service.GetFieldDataTypes(True).Count)
+        _db.Run("INSERT INTO CustomFieldGroupInstruments VALUES (1, 5)")
         service.DeleteCustomFieldGroup(group)
-        Assert.Equal(0, _db.Scalar(Of Integer)("SELECT (SELECT COUNT(*) FROM CustomFields) + (SELECT COUNT(*) FROM CustomFieldGroups)"))
+        Assert.Equal(0, _db.Scalar(Of Integer)("SELECT (SELECT COUNT(*) FROM CustomFields) + (SELECT COUNT(*) FROM CustomFieldGroups) + (SELECT COUNT(*) FROM CustomFieldGroupInstruments)"))
     End Sub
 
     <Fact>

@@ -31,7 +31,8 @@ Public Class DepartmentServiceTests
         Dim y = Date.Today.Year
         _db.Run("INSERT INTO Departments (Name, ResetIncrementalAnnually, NextAvailableDocumentNumber, LastIncrementalResetYear) VALUES ('A', 1, 50, @y - 1), ('B', 1, 50, @y), ('C', 0, 50, NULL)", New With {y})
         Assert.Equal({"A", "B"}, _service.GetDepartmentsThatResetIncrementalAnnually())
+        _service.SaveDepartment(New Department With {.Name = "D", .ResetIncrementalAnnually = True, .NextAvailableDocumentNumber = 500}, False)
         _service.ResetNextAvailableDocumentNumberForApplicableDepartments()
-        Assert.Equal($"1 {y},50 {y},50 ", _db.Scalar(Of String)("SELECT group_concat(NextAvailableDocumentNumber || ' ' || ifnull(LastIncrementalResetYear, '')) FROM Departments"))
+        Assert.Equal($"1 {y},50 {y},50 ,500 {y}", _db.Scalar(Of String)("SELECT group_concat(NextAvailableDocumentNumber || ' ' || ifnull(LastIncrementalResetYear, '')) FROM Departments"))
     End Sub
 End Class

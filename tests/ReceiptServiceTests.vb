@@ -12,9 +12,9 @@ Public Class ReceiptServiceTests
         Dim pages As New FeeInput With {.Name = "Pages", .Code = "P"}
         Assert.Empty(_service.SaveFeeInput(pages, True))
         Assert.Equal("Pages", _service.GetFeeInputEntity(pages.FeeInputId).Name)
-        Assert.Equal("Pages", _service.ConvertFeeInputCodeToName("P"c))
+        Assert.Equal("Pages", _service.ConvertFeeInputCodeToName("p"c))
         Assert.Equal("", _service.ConvertFeeInputCodeToName("X"c))
-        Assert.Equal({"X"}, _service.GetUnmatchedFeeInputs(New List(Of String) From {"P", "X"}))
+        Assert.Equal({"X"}, _service.GetUnmatchedFeeInputs(New List(Of String) From {"p", "X"}))
         _db.Run("INSERT INTO FeeItems (FeeStructureId, FeeInputId) VALUES (1, 1)")
         Assert.Single(_service.DeleteFeeInput(1, "P"))
         _db.Run("DELETE FROM FeeItems")
@@ -31,7 +31,7 @@ Public Class ReceiptServiceTests
         Assert.Equal(3, _service.ValidateFeeItem(New FeeItem With {.FeeStructureId = 9, .AccountId = 2, .Amount = -1}).Count)
         _service.UpdateFeeItemActiveStatus(item.FeeItemId, False)
         Assert.Equal(0, _db.Scalar(Of Integer)("SELECT IsActive FROM FeeItems"))
-        Assert.Equal({"Deed"}, _service.GetMatchingFeeStructures(New List(Of String) From {"Deed", "Plat"}))
+        Assert.Equal({"Deed"}, _service.GetMatchingFeeStructures(New List(Of String) From {"deed", "Plat"}))
         Dim info = _service.GetFeeStructuresListInitializationInfo()
         Assert.Equal({"", "Parcel"}, info.FeeInputInputInitializationInfo.CustomFields.Select(Function(c) c.DisplayText))
         Assert.Equal("P", info.FeeInputs.Single().Code)
@@ -59,16 +59,17 @@ Public Class ReceiptServiceTests
     End Sub
 
     <Fact>
-    Public Sub PaymentTypes_AreSavedFilteredAndDeletedOnlyWhenUnused()
+    Public Sub PaymentTypes_AreSavedFilteredAndDeletedWhenUnusedElseMadeInactive()
         Assert.Empty(_service.SavePaymentType(New PaymentType With {.Name = "Check", .RequiresReference = True, .IsRefund = True}, True))
         Assert.Empty(_service.SavePaymentType(New PaymentType With {.Name = "Cash", .IsCash = True}, True))
         Assert.Equal(2, _service.GetCashPaymentTypeID())
         Assert.True(_service.IsReferenceRequiredForPaymentType(1))
         Assert.Equal("Check", _service.GetPaymentTypes(New PaymentTypeCriteria With {.OnlyIncludeFlaggedAsRefund = True}).Single().Name)
         _db.Run("INSERT INTO Transactions (Amount, PaymentTypeId) VALUES (5, 2)")
-        Assert.Single(_service.DeletePaymentType(2))
+        Assert.Contains("inactive", _service.DeletePaymentType(2).Single().Message)
         Assert.Empty(_service.DeletePaymentType(1))
         Assert.Equal("Cash", _service.GetPaymentTypes(New PaymentTypeCriteria()).Single().Name)
+        Assert.Equal(0, _db.Scalar(Of Integer)("SELECT IsActive FROM PaymentTypes"))
     End Sub
 
     <Fact>
