@@ -18,7 +18,7 @@ Public Class ReceiptProcessor
         For Each item In feeStructureEntities.SelectMany(Function(s) s.FeeItems)
             item.FeeStructureId = newIds(item.ExportLineNumber)
             item.FeeInputId = QueryFirst(Of Integer?)("SELECT FeeInputId FROM FeeInputs WHERE Code = @FeeInputCode COLLATE NOCASE", item)
-            item.FeeItemId = Insert("INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive, ShowAsReceiptItem) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive, @ShowAsReceiptItem)", item)
+            item.FeeItemId = Insert(InsertFeeItemSql, item)
         Next
     End Sub
 
@@ -157,7 +157,7 @@ Public Class ReceiptProcessor
 
     Public Function SaveFeeItem(feeItem As FeeItem, doValidation As Boolean) As List(Of ValidationItem)
         Dim items = If(doValidation, ValidateFeeItem(feeItem), New List(Of ValidationItem))
-        If items.Count = 0 Then feeItem.FeeItemId = InsertOrUpdate(feeItem.FeeItemId, "INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive, ShowAsReceiptItem) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive, @ShowAsReceiptItem)", "UPDATE FeeItems SET FeeStructureId = @FeeStructureId, Name = @Name, FeeInputId = @FeeInputId, Amount = @Amount, AccountId = @AccountId, IsActive = @IsActive, ShowAsReceiptItem = @ShowAsReceiptItem WHERE FeeItemId = @FeeItemId", feeItem)
+        If items.Count = 0 Then feeItem.FeeItemId = InsertOrUpdate(feeItem.FeeItemId, InsertFeeItemSql, "UPDATE FeeItems SET FeeStructureId = @FeeStructureId, Name = @Name, FeeInputId = @FeeInputId, Amount = @Amount, AccountId = @AccountId, IsActive = @IsActive, ShowAsReceiptItem = @ShowAsReceiptItem WHERE FeeItemId = @FeeItemId", feeItem)
         Return items
     End Function
 
@@ -314,6 +314,8 @@ Public Class ReceiptProcessor
     Public Sub VoidAdjustmentAndRelatedTransactions(args As VoidAdjustmentArgs)
         Execute("UPDATE Receipts SET IsVoid = 1 WHERE ReceiptId = @ReceiptId; UPDATE Transactions SET IsVoid = 1 WHERE ReceiptId = @ReceiptId", args)
     End Sub
+
+    Private Const InsertFeeItemSql As String = "INSERT INTO FeeItems (FeeStructureId, Name, FeeInputId, Amount, AccountId, IsActive, ShowAsReceiptItem) VALUES (@FeeStructureId, @Name, @FeeInputId, @Amount, @AccountId, @IsActive, @ShowAsReceiptItem)"
 
     Private Shared ReadOnly InPeriod As String = "t.IsVoid = 0 AND " & InDateRange("t.TransactionDate", "StartDate", "EndDate")
 
