@@ -264,7 +264,7 @@ Public Class ReportsService
     End Function
 
     Public Function GetFeeAndReceptionReportFormInitializationInfo(userId As Integer, serverName As String, databaseName As String)
-        Argument.IsNotNullOrWhiteSpace(userId, "userId")
+        Argument.IsNumericAndGreaterThanZero(userId, "userId")
         Argument.IsNotNullOrWhiteSpace(serverName, "serverName")
         Argument.IsNotNullOrWhiteSpace(databaseName, "databaseName")
 
