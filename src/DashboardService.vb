@@ -82,13 +82,13 @@ Public Class DashboardService
                 ' query is still enumerating it would break that enumeration.
                 Dim widgetsToRemove As New List(Of WidgetEntity)
                 ' A widget with a blank ViewSecurityKeyId needs no permission and is always kept.
-                For Each widget1 As WidgetEntity In category.Widgets.Where(Function(widget) Not String.IsNullOrWhiteSpace(widget.ViewSecurityKeyId))
+                For Each securedWidget As WidgetEntity In category.Widgets.Where(Function(widget) Not String.IsNullOrWhiteSpace(widget.ViewSecurityKeyId))
                     ' One authorization check is made per secured widget, so the cost grows with
                     ' the number of keyed widgets.
-                    If _securityProcessor.Value.IsUserAuthorized(criteria.UserId.Value, widget1.ViewSecurityKeyId) = False Then
-                        widgetsToRemove.Add(widget1)
+                    If _securityProcessor.Value.IsUserAuthorized(criteria.UserId.Value, securedWidget.ViewSecurityKeyId) = False Then
+                        widgetsToRemove.Add(securedWidget)
                     End If
-                Next widget1
+                Next securedWidget
                 If widgetsToRemove.Any() Then
                     For Each widget As WidgetEntity In widgetsToRemove
                         category.Widgets.Remove(widget)

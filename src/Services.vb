@@ -238,8 +238,8 @@ Public Class ReportsService
             _LoadFeeAndReceptionReportPartyData(criteria, reportData, documentIds)
         End If
         If criteria.ShowLegals Then
-            Dim legalsCathedral = New LegalsCriteria() With {.DocumentIdFilter = documentIds}
-            reportData.Legals = _legalsProcessor.Value.GetLegalsByDocumentId(legalsCathedral)
+            Dim legalsCriteria = New LegalsCriteria() With {.DocumentIdFilter = documentIds}
+            reportData.Legals = _legalsProcessor.Value.GetLegalsByDocumentId(legalsCriteria)
         End If
         ' Both directions of document relations are loaded, so the report can show links to and
         ' from each document.
