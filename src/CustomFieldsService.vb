@@ -52,10 +52,7 @@ Public Class CustomFieldsService
     End Sub
 
     Public Function GetCustomFieldsGroupList() As List(Of CustomFieldGroup)
-        Dim response As List(Of CustomFieldGroup)
-        response = _CustomFieldsProcessor.Value.GetCustomFieldsGroupList
-
-        Return response
+        Return _CustomFieldsProcessor.Value.GetCustomFieldsGroupList
     End Function
 
 

@@ -131,10 +131,7 @@ Public Class DashboardService
     ''' <remarks>This is used to populate the Edit Public Dashboard form.</remarks>
     Public Function GetDashboardWidgets(ByVal dashboardId As Long) _
         As List(Of UserDashboardLoader)
-        Dim response As List(Of UserDashboardLoader)
-        response = _dashboardProcessor.Value.GetDashboardWidgets(dashboardId)
-
-        Return response
+        Return _dashboardProcessor.Value.GetDashboardWidgets(dashboardId)
     End Function
 
 
@@ -145,10 +142,7 @@ Public Class DashboardService
     ''' <returns>The list of dashboards</returns>
     Public Function GetUserDashboardList(ByVal userId As Integer, ByVal countyDashboardLayout As String, ByVal publicDashboardLayout As String) _
         As List(Of UserDashboardList)
-        Dim response As List(Of UserDashboardList)
-        response = _dashboardProcessor.Value.GetUserDashboardList(userId)
-
-        Return response
+        Return _dashboardProcessor.Value.GetUserDashboardList(userId)
     End Function
 
 

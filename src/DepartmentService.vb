@@ -73,10 +73,7 @@ Public Class DepartmentService
     End Function
 
     Public Function GetDepartmentsList() As List(Of DepartmentListItem)
-        Dim response As List(Of DepartmentListItem)
-        response = _DepartmentProcessor.Value.GetDepartmentsList
-
-        Return response
+        Return _DepartmentProcessor.Value.GetDepartmentsList
     End Function
 
     Public Function GetDepartmentName(ByVal departmentId As Integer) As String

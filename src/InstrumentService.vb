@@ -139,8 +139,7 @@ Public Class InstrumentService
     End Function
 
     Public Function IsInstrumentDocumentType(instrumentId As Integer) As Boolean
-        Dim isDocumentType As Boolean = _instrumentProcessor.Value.IsInstrumentDocumentType(instrumentId)
-        Return isDocumentType
+        Return _instrumentProcessor.Value.IsInstrumentDocumentType(instrumentId)
     End Function
 
     ''' <summary>

@@ -62,8 +62,7 @@ Public Class LegalsService
     ''' </summary>
     Public Function GetSurveyNamesForDropDown() As List(Of String)
 
-        Dim surveyNames = _legalsProcessor.Value.GetSurveyNamesForDropDown()
-        Return surveyNames
+        Return _legalsProcessor.Value.GetSurveyNamesForDropDown()
     End Function
 
 #End Region

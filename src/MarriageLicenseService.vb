@@ -69,9 +69,7 @@ Public Class MarriageLicenseService
             Argument.IsNotNullOrWhiteSpace(criteria.EndReasonDescription, "criteria.EndReasonDescription")
         End If
 
-        Dim endReasonEntity = _marriageLicenseProcessor.Value.GetMarriageEndReasonEntity(criteria)
-
-        Return endReasonEntity
+        Return _marriageLicenseProcessor.Value.GetMarriageEndReasonEntity(criteria)
     End Function
 
     Public Function GetMarriageStateEntity(criteria As StateCriteria) As MarriageStateEntity
@@ -84,9 +82,7 @@ Public Class MarriageLicenseService
             Argument.IsNotNullOrWhiteSpace(criteria.StateAbbreviation, "criteria.StateAbbreviation")
         End If
 
-        Dim stateEntity = _marriageLicenseProcessor.Value.GetMarriageStateEntity(criteria)
-
-        Return stateEntity
+        Return _marriageLicenseProcessor.Value.GetMarriageStateEntity(criteria)
     End Function
 
     Public Function GetMarriageRaceEntity(criteria As MarriageRaceCriteria) As MarriageRaceEntity
@@ -98,9 +94,7 @@ Public Class MarriageLicenseService
             Argument.IsNotNullOrWhiteSpace(criteria.RaceDescription, "criteria.RaceDescription")
         End If
 
-        Dim raceEntity = _marriageLicenseProcessor.Value.GetMarriageRaceEntity(criteria)
-
-        Return raceEntity
+        Return _marriageLicenseProcessor.Value.GetMarriageRaceEntity(criteria)
     End Function
 
     Public Function GetMarriageStateFromString(stateString As String) As MarriageStates
@@ -108,16 +102,14 @@ Public Class MarriageLicenseService
         ' The check runs before Value is read, so a blank string fails before the processor is
         ' created or called.
         Argument.IsNotNullOrWhiteSpace(stateString, "stateString")
-        Dim returnValue = _marriageLicenseProcessor.Value.GetMarriageStateFromString(stateString)
-        Return returnValue
+        Return _marriageLicenseProcessor.Value.GetMarriageStateFromString(stateString)
     End Function
 
 
     Public Function IsMasterControlNumberUsed(masterControlNumber As String) As Boolean
         ' The same applies here: a blank master control number fails before any lookup runs.
         Argument.IsNotNullOrWhiteSpace(masterControlNumber, "masterControlNumber")
-        Dim returnValue As Boolean = _marriageLicenseProcessor.Value.IsMasterControlNumberUsed(masterControlNumber)
-        Return returnValue
+        Return _marriageLicenseProcessor.Value.IsMasterControlNumberUsed(masterControlNumber)
     End Function
 
     Public Sub UpdateMarriageLicenseSettings(marriageStateFieldEntities As List(Of MarriageStateFieldEntity))
