@@ -110,13 +110,13 @@ Public Class PublicPrintingService
 
         Argument.IsNumericAndGreaterThanZero(userId, "userID")
 
-        Dim q As New PublicPrintingOptionsInitializationInfo()
+        Dim response As New PublicPrintingOptionsInitializationInfo()
 
         ' Get departments
         Dim departmentCriteria As New DepartmentCriteria()
         departmentCriteria.UserId = userId
         departmentCriteria.IncludeAdditionalItemFirst = True
-        q.Departments = _departmentProcessor.Value.GetDepartmentsForSelection(departmentCriteria)
+        response.Departments = _departmentProcessor.Value.GetDepartmentsForSelection(departmentCriteria)
 
         Dim deptID As String = _utilitiesProcessor.Value.GetOption(New OptionCriteria() With {.OptionKey = "public_printing_department"})
         Dim instrumentID As String = _utilitiesProcessor.Value.GetOption(New OptionCriteria() With {.OptionKey = "public_printing_instrument"})
@@ -124,10 +124,10 @@ Public Class PublicPrintingService
         ' Unlike ArePublicPrintingOptionsSet, this accepts zero or negative values. CInt rounds
         ' half to even, so "2.5" becomes 2, and a value outside Integer range throws. A
         ' non-numeric value leaves the property untouched.
-        If IsNumeric(deptID) Then q.PublicPrintingDepartment = CInt(deptID)
-        If IsNumeric(instrumentID) Then q.PublicPrintingInstrument = CInt(instrumentID)
+        If IsNumeric(deptID) Then response.PublicPrintingDepartment = CInt(deptID)
+        If IsNumeric(instrumentID) Then response.PublicPrintingInstrument = CInt(instrumentID)
 
-        Return q
+        Return response
 
     End Function
 

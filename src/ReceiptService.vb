@@ -241,7 +241,7 @@ Public Class ReceiptService
     ''' </summary>
     ''' <returns></returns>
     Public Function GetEditReceiptAdjustmentTypeInitializationInfo() As EditReceiptAdjustmentTypeInitializationInfo
-        Dim q As New InitializationInfo.EditReceiptAdjustmentTypeInitializationInfo
+        Dim response As New InitializationInfo.EditReceiptAdjustmentTypeInitializationInfo
 
         ' Get payment types for selection
         Dim paymentTypeCriteria As New PaymentTypeCriteria()
@@ -250,7 +250,7 @@ Public Class ReceiptService
         paymentTypeCriteria.IncludeInitialEntry = True
         paymentTypeCriteria.InitialEntryText = ""
         paymentTypeCriteria.OnlyIncludeFlaggedAsRefund = True
-        q.PaymentTypes = _receiptProcessor.Value.GetPaymentTypesForSelection(paymentTypeCriteria)
+        response.PaymentTypes = _receiptProcessor.Value.GetPaymentTypesForSelection(paymentTypeCriteria)
 
         ' Get accounts for selection
         Dim accountCriteria As New AccountCriteria()
@@ -259,9 +259,9 @@ Public Class ReceiptService
         accountCriteria.RevenueAccountTypeFilter = RevenueAccountTypes.Revenue
         accountCriteria.IncludeInitialEntry = True
         accountCriteria.InitialEntryText = ""
-        q.RevenueAccounts = _accountProcessor.Value.GetAccountsForSelection(accountCriteria)
+        response.RevenueAccounts = _accountProcessor.Value.GetAccountsForSelection(accountCriteria)
 
-        Return q
+        Return response
 
     End Function
 
@@ -282,20 +282,20 @@ Public Class ReceiptService
     End Function
 
     Public Function GetFeeStructuresListInitializationInfo() As DocuProCommon.POCO.InitializationInfo.FeeStructuresListInitializationInfo
-        Dim q As New DocuProCommon.POCO.InitializationInfo.FeeStructuresListInitializationInfo
+        Dim response As New DocuProCommon.POCO.InitializationInfo.FeeStructuresListInitializationInfo
 
         ' Created here so the next line has an object to fill. The container is not relied on to
         ' create it.
-        q.FeeInputInputInitializationInfo = New InitializationInfo.EditFeeInputInitializationInfo()
+        response.FeeInputInputInitializationInfo = New InitializationInfo.EditFeeInputInitializationInfo()
 
-        q.FeeInputInputInitializationInfo.CustomFields = _receiptProcessor.Value.GetCustomFieldsForSelection(True)
+        response.FeeInputInputInitializationInfo.CustomFields = _receiptProcessor.Value.GetCustomFieldsForSelection(True)
         ' This is the same list that GetFeeInputs returns.
-        q.FeeInputs = _receiptProcessor.Value.GetFeeInputs()
+        response.FeeInputs = _receiptProcessor.Value.GetFeeInputs()
 
         ' Get fee structures
-        q.FeeStructures = _receiptProcessor.Value.GetFeeStructures()
+        response.FeeStructures = _receiptProcessor.Value.GetFeeStructures()
 
-        Return q
+        Return response
     End Function
 
     ''' <summary>
@@ -404,7 +404,7 @@ Public Class ReceiptService
     ''' <returns>ReceiptAdjustmentFormInitializationInfo</returns>
     ''' <remarks></remarks>
     Public Function GetReceiptAdjustmentInitializationInfo(userId As Integer) As DocuProCommon.POCO.InitializationInfo.ReceiptAdjustmentFormInitializationInfo
-        Dim q As New DocuProCommon.POCO.InitializationInfo.ReceiptAdjustmentFormInitializationInfo
+        Dim response As New DocuProCommon.POCO.InitializationInfo.ReceiptAdjustmentFormInitializationInfo
 
         ' Build the criterias
         Dim adjTypeCriteria As New ReceiptAdjustmentTypeCriteria()
@@ -419,24 +419,24 @@ Public Class ReceiptService
         ' Only active cash drawers are offered.
         cashDrawerCriteria.IncludeInactive = False
 
-        q.AdjustmentTypes = _receiptProcessor.Value.GetReceiptAdjustmentTypesForSelection(adjTypeCriteria)
-        q.CashDrawers = _receiptProcessor.Value.GetCashDrawersForSelection(cashDrawerCriteria)
-        q.PaymentTypes = _receiptProcessor.Value.GetPaymentTypesForSelection(paymentTypeCriteria)
-        q.UseLongTimeFormat = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "use_long_time_format"})
-        q.SetReceiptDateTimeOnSave = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "receipttime_on_save"})
-        q.SetReceiptDateTimeOnOpen = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "default_receipttime"})
+        response.AdjustmentTypes = _receiptProcessor.Value.GetReceiptAdjustmentTypesForSelection(adjTypeCriteria)
+        response.CashDrawers = _receiptProcessor.Value.GetCashDrawersForSelection(cashDrawerCriteria)
+        response.PaymentTypes = _receiptProcessor.Value.GetPaymentTypesForSelection(paymentTypeCriteria)
+        response.UseLongTimeFormat = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "use_long_time_format"})
+        response.SetReceiptDateTimeOnSave = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "receipttime_on_save"})
+        response.SetReceiptDateTimeOnOpen = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "default_receipttime"})
         ' This must stay after the two lines above because it reads both flags. When on-save and
         ' on-open are both False and the property is not already True, it becomes True. If either
         ' flag is True, it becomes False.
-        q.LeaveReceiptDateTimeBlank = if(q.SetReceiptDateTimeOnSave = False AndAlso q.SetReceiptDateTimeOnOpen = False AndAlso q.LeaveReceiptDateTimeBlank = False, True, False)
-        q.LeaveReceiptTimeBlank = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "default_receiptdate"})
+        response.LeaveReceiptDateTimeBlank = if(response.SetReceiptDateTimeOnSave = False AndAlso response.SetReceiptDateTimeOnOpen = False AndAlso response.LeaveReceiptDateTimeBlank = False, True, False)
+        response.LeaveReceiptTimeBlank = _utilitiesProcessor.Value.GetBooleanOption(New OptionCriteria() With {.OptionKey = "default_receiptdate"})
 
         ' Voiding one's own adjustments and voiding other users' adjustments are separate
         ' permissions. Both are checked for userId, which is not validated here.
-        q.CanVoidOwnAdjustment = _securityProcessor.Value.IsUserAuthorized(userId, "adj_void_own")
-        q.CanVoidOthersAdjustment = _securityProcessor.Value.IsUserAuthorized(userId, "adj_void_otheruser")
+        response.CanVoidOwnAdjustment = _securityProcessor.Value.IsUserAuthorized(userId, "adj_void_own")
+        response.CanVoidOthersAdjustment = _securityProcessor.Value.IsUserAuthorized(userId, "adj_void_otheruser")
 
-        Return q
+        Return response
     End Function
 
     ''' <summary>
@@ -481,18 +481,18 @@ Public Class ReceiptService
     ''' <param name="receiptId"></param>
     ''' <returns></returns>
     Public Function GetSupportReceiptDetails(receiptId As Long, receiptType As ReceiptTypes) As SupportReceiptDetails
-        Dim q As New SupportReceiptDetails
+        Dim response As New SupportReceiptDetails
 
         ' ReceiptDetails always holds exactly one entry, the single detail row wrapped in a list.
         ' The row is added even if the processor returns Nothing.
-        q.ReceiptDetails = New List(Of SupportReceiptDetailsGridItem)()
-        q.ReceiptDetails.Add(_receiptProcessor.Value.GetSupportReceiptDetails(receiptId))
+        response.ReceiptDetails = New List(Of SupportReceiptDetailsGridItem)()
+        response.ReceiptDetails.Add(_receiptProcessor.Value.GetSupportReceiptDetails(receiptId))
 
         ' Transactions and receipt items are read by receipt ID only.
-        q.Transactions = _receiptProcessor.Value.GetSupportTransactionItemsForReciept(receiptId)
-        q.ReceiptDetailItems = _receiptProcessor.Value.GetSupportReceiptItemsForReceipt(receiptId)
+        response.Transactions = _receiptProcessor.Value.GetSupportTransactionItemsForReciept(receiptId)
+        response.ReceiptDetailItems = _receiptProcessor.Value.GetSupportReceiptItemsForReceipt(receiptId)
 
-        Return q
+        Return response
     End Function
 
     ''' <summary>
@@ -510,11 +510,11 @@ Public Class ReceiptService
     ''' <param name="receiptId"></param>
     ''' <returns></returns>
     Public Function GetVoidReceipt(receiptId As Integer) As DocuProCommon.POCO.InitializationInfo.VoidAdjustmentInitializationInfo
-        Dim q As New DocuProCommon.POCO.InitializationInfo.VoidAdjustmentInitializationInfo
+        Dim response As New DocuProCommon.POCO.InitializationInfo.VoidAdjustmentInitializationInfo
         ' Only VoidReceipt is filled; the other members keep their defaults.
-        q.VoidReceipt = _receiptProcessor.Value.GetVoidReceipt(receiptId)
+        response.VoidReceipt = _receiptProcessor.Value.GetVoidReceipt(receiptId)
 
-        Return q
+        Return response
     End Function
 
     ''' <summary>
